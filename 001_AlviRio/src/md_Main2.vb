@@ -119,7 +119,7 @@ iTrialDays As String
             ProductName = lines(0)
 
             If ProductName.ToUpper = "SAVE_APPS" Then
-                md_Main_3.GenerateApps_xml(answerfileName)
+                md_Main_3.GenerateApps_xml(answerfilepath)
                 Exit Sub
             ElseIf ProductName.ToUpper = "KEYGEN" Then
                 Dim lic_Product As String = lines(1)

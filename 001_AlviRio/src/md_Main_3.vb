@@ -74,7 +74,12 @@ Friend Class md_Main_3
         Catch ex As Exception
             MessageBox.Show(ex.Message, My.Application.Info.ProductName)
         End Try
-        System.Diagnostics.Process.Start(Path.GetDirectoryName(answerpath))
+        Try
+            System.Diagnostics.Process.Start(Path.GetDirectoryName(answerpath))
+        Catch ex As System.ComponentModel.Win32Exception
+            ' Mono 6 does not hand a folder to the system's opener (mono/mono#17204): call the opener itself.
+            System.Diagnostics.Process.Start("xdg-open", """" & Path.GetDirectoryName(answerpath) & """")
+        End Try
 
     End Sub
 
