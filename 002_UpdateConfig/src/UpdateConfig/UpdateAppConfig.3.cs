@@ -23,6 +23,7 @@ using Xceed.Utils.Collections;
 using Xceed.Utils;
 using System.Data.OleDb;
 using Microsoft.Win32;
+using DataRow = System.Data.DataRow;
 
 namespace UpdateConfig
 {

@@ -15,8 +15,6 @@ using Xceed.Grid;
 using Xceed.Grid.Collections;
 using Xceed.Editors;
 
-using FENROTOR_Process_Monitor_Service_Configurator.ProcessMonitorServiceOperations;
-using FENROTOR_Process_Monitor_Service_Configurator;
 
 namespace UpdateConfig
 {

@@ -219,7 +219,7 @@ namespace UpdateConfig
                     }
                 }
 
-                saveConfigDoc(cfgDoc, AppDomain.CurrentDomain.BaseDirectory + "FENROTOR Process Monitor Service Configurator.exe.Config");
+                saveConfigDoc(cfgDoc, AppDomain.CurrentDomain.BaseDirectory + "FENROTOR Process Monitor Service Configurator.exe.config");
                 return true;
             }
             catch
