@@ -5,7 +5,10 @@
 // refuses: not registered, no company, no demo date, no error.
 // "/install" registers it as Windows' installer does, under
 // HKLM\SYSTEM\CurrentControlSet\Services\FENROTOR Process Monitor Service (ImagePath, Start, DisplayName).
+// Its program is a link to the Mono runtime named after the service, which runs this stand-in: so the
+// service's process has the service's name, as on Windows.
 using System;
+using System.Diagnostics;
 using System.IO;
 using System.Net;
 using System.Text;
@@ -23,9 +26,13 @@ namespace ProcessMonitorService
             string folder = AppDomain.CurrentDomain.BaseDirectory;
             if (args.Length > 0 && args[0] == "/install")
             {
+                string host = Path.Combine(folder, ServiceName);
+                string runtime = "/proc/" + Process.GetCurrentProcess().Id + "/exe";
+                if (Run("ln", "-fL", runtime, host) != 0 && Run("cp", "-fL", runtime, host) != 0)
+                    return 1;
                 using (RegistryKey service = Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Services\" + ServiceName))
                 {
-                    service.SetValue("ImagePath", "\"" + Path.Combine(folder, ServiceName + ".exe") + "\"");
+                    service.SetValue("ImagePath", "\"" + host + "\" \"" + Path.Combine(folder, ServiceName + ".exe") + "\"");
                     service.SetValue("Start", 3);
                     service.SetValue("DisplayName", ServiceName);
                 }
@@ -42,6 +49,15 @@ namespace ProcessMonitorService
             Console.WriteLine(ServiceName + " listens at " + address);
             while (true)
                 Answer(listener.GetContext());
+        }
+
+        private static int Run(string program, params string[] arguments)
+        {
+            using (Process process = Process.Start(new ProcessStartInfo(program, "\"" + string.Join("\" \"", arguments) + "\"") { UseShellExecute = false }))
+            {
+                process.WaitForExit();
+                return process.ExitCode;
+            }
         }
 
         private static void Answer(HttpListenerContext context)

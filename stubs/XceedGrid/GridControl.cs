@@ -126,6 +126,8 @@ namespace Xceed.Grid
             get { return view.CurrentCell == null ? null : RowAt(view.CurrentCell.RowIndex); }
         }
 
+        internal bool Initializing { get { return initializing > 0; } }
+
         public event AddingDataRowEventHandler AddingDataRow;
         public event EventHandler DataRowsChanged;
 
@@ -138,12 +140,6 @@ namespace Xceed.Grid
         {
             initializing--;
             ColumnsChanged();
-        }
-
-        public override void Refresh()
-        {
-            ShowRows();
-            base.Refresh();
         }
 
         public void ApplyStyleSheet(StyleSheet styleSheet)
@@ -220,8 +216,7 @@ namespace Xceed.Grid
         {
             if (initializing > 0)
                 return;
-            syncing++;
-            try
+            Syncing(delegate
             {
                 LeaveCurrentCell();
                 view.Columns.Clear();
@@ -229,11 +224,7 @@ namespace Xceed.Grid
                     view.Columns.Add(CreateViewColumn(column));
                 view.ColumnHeadersVisible = fixedHeaderRows.OfType<ColumnManagerRow>().Any();
                 view.AllowUserToResizeColumns = fixedHeaderRows.OfType<ColumnManagerRow>().Any(r => r.AllowColumnResize);
-            }
-            finally
-            {
-                syncing--;
-            }
+            });
             ShowRows();
         }
 
@@ -246,17 +237,44 @@ namespace Xceed.Grid
                 ColumnsChanged();
                 return;
             }
-            syncing++;
-            try
+            Quietly(delegate
             {
                 viewColumn.HeaderText = column.Title ?? column.FieldName;
                 viewColumn.Width = column.Width;
                 viewColumn.Visible = column.Visible;
+            });
+        }
+
+        /// <summary>Changes the view's values from the model without handing its events back.</summary>
+        private void Quietly(MethodInvoker change)
+        {
+            syncing++;
+            try
+            {
+                change();
             }
             finally
             {
                 syncing--;
             }
+        }
+
+        /// <summary>Changes the view's rows or columns from the model; no cell begins editing (and takes the focus) meanwhile.</summary>
+        private void Syncing(MethodInvoker change)
+        {
+            DataGridViewEditMode editMode = view.EditMode;
+            Quietly(delegate
+            {
+                view.EditMode = DataGridViewEditMode.EditProgrammatically;
+                try
+                {
+                    change();
+                }
+                finally
+                {
+                    view.EditMode = editMode;
+                }
+            });
         }
 
         private void LeaveCurrentCell()
@@ -305,8 +323,7 @@ namespace Xceed.Grid
         {
             if (initializing > 0 || view.Columns.Count == 0)
                 return;
-            syncing++;
-            try
+            Syncing(delegate
             {
                 LeaveCurrentCell();
                 view.Rows.Clear();
@@ -322,11 +339,7 @@ namespace Xceed.Grid
                 SelectViewRows();
                 if (view.IsCurrentCellInEditMode)
                     view.RefreshEdit();
-            }
-            finally
-            {
-                syncing--;
-            }
+            });
         }
 
         /// <summary>A row's cell values in the order of the view's columns.</summary>
@@ -357,17 +370,12 @@ namespace Xceed.Grid
             DataGridViewColumn viewColumn = view.Columns[cell.FieldName];
             if (index < 0 || index >= view.Rows.Count || viewColumn == null)
                 return;
-            syncing++;
-            try
+            Quietly(delegate
             {
                 view.Rows[index].Cells[viewColumn.Index].Value = cell.Value;
                 if (view.IsCurrentCellInEditMode && view.CurrentCell.RowIndex == index && view.CurrentCell.ColumnIndex == viewColumn.Index)
                     view.RefreshEdit();
-            }
-            finally
-            {
-                syncing--;
-            }
+            });
         }
 
         internal void ShowRow(DataRow row)
@@ -375,15 +383,10 @@ namespace Xceed.Grid
             int index = ViewRowOf(row);
             if (index < 0 || index >= view.Rows.Count)
                 return;
-            syncing++;
-            try
+            Quietly(delegate
             {
                 FillViewRow(row, index);
-            }
-            finally
-            {
-                syncing--;
-            }
+            });
         }
 
         private void SelectViewRows()
@@ -407,15 +410,11 @@ namespace Xceed.Grid
         {
             if (view.Columns.Count > 0 && initializing == 0)
             {
-                syncing++;
-                try
+                Syncing(delegate
                 {
-                    view.Rows.Insert(dataRows.Count - 1, ViewValues(row));
-                }
-                finally
-                {
-                    syncing--;
-                }
+                    view.Rows.Insert(dataRows.Count - 1, 1);
+                    FillViewRow(row, dataRows.Count - 1);
+                });
             }
             RaiseDataRowsChanged();
         }
@@ -426,16 +425,11 @@ namespace Xceed.Grid
             selectedRows.Remove(row);
             if (index < view.Rows.Count)
             {
-                syncing++;
-                try
+                Syncing(delegate
                 {
                     view.Rows.RemoveAt(index);
                     SelectViewRows();
-                }
-                finally
-                {
-                    syncing--;
-                }
+                });
             }
             RaiseDataRowsChanged();
         }
@@ -485,7 +479,8 @@ namespace Xceed.Grid
                 foreach (Cell cell in insertion.Cells)
                     cell.SetValueQuietly(null);
             }
-            ShowRows();
+            if (dataRows.Count < view.Rows.Count)
+                Quietly(delegate { FillViewRow(insertion, dataRows.Count); });
         }
 
         private void OnViewCellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
@@ -531,7 +526,7 @@ namespace Xceed.Grid
 
         private void OnViewDirtyStateChanged(object sender, EventArgs e)
         {
-            if ((view.CurrentCell is DataGridViewCheckBoxCell || view.CurrentCell is DataGridViewComboBoxCell) && view.IsCurrentCellDirty)
+            if (view.CurrentCell is DataGridViewCheckBoxCell && view.IsCurrentCellDirty)
                 view.CommitEdit(DataGridViewDataErrorContexts.Commit);
         }
 
@@ -589,6 +584,18 @@ namespace Xceed.Grid
             Column column = (Column)view.Columns[view.CurrentCell.ColumnIndex].Tag;
             if (column.CellEditorManager is NumericEditor)
                 e.Control.KeyPress += OnNumericKeyPress;
+            ComboBox comboBox = e.Control as ComboBox;
+            if (comboBox == null)
+                return;
+            comboBox.SelectionChangeCommitted -= OnComboBoxPicked;
+            comboBox.SelectionChangeCommitted += OnComboBoxPicked;
+        }
+
+        /// <summary>A value picked from a drop-down list is taken at once.</summary>
+        private void OnComboBoxPicked(object sender, EventArgs e)
+        {
+            view.NotifyCurrentCellDirty(true);
+            view.CommitEdit(DataGridViewDataErrorContexts.Commit);
         }
 
         private static void OnNumericKeyPress(object sender, KeyPressEventArgs e)

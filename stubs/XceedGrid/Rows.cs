@@ -43,7 +43,10 @@ namespace Xceed.Grid
         }
     }
 
-    /// <summary>A row with one cell per column of its grid; cells missing for a column are made when read.</summary>
+    /// <summary>
+    /// A row with one cell per column of its grid: the cells that the designer does not add are made
+    /// when the cells are read after the grid's initialization.
+    /// </summary>
     public abstract class CellRow : Row, ISupportInitialize
     {
         private readonly CellList cells;
@@ -57,7 +60,7 @@ namespace Xceed.Grid
         {
             get
             {
-                if (Grid != null)
+                if (Grid != null && !Grid.Initializing)
                 {
                     foreach (Column column in Grid.Columns)
                     {
