@@ -31,7 +31,7 @@ namespace Xceed.Grid
         private int initializing;
         private int syncing;
         private bool insertionBegun;
-        private bool insertionChanged;
+        private readonly HashSet<string> typedFields = new HashSet<string>();
         private int lastViewRow = -1;
 
         public GridControl()
@@ -451,7 +451,7 @@ namespace Xceed.Grid
 
         /// <summary>
         /// Adds the values typed into the insertion row as a new data row, after AddingDataRow, and
-        /// empties the insertion row. Nothing is added when no value was typed.
+        /// empties the insertion row. Nothing is added when no typed value is left.
         /// </summary>
         internal void CommitInsertionRow()
         {
@@ -460,9 +460,9 @@ namespace Xceed.Grid
                 return;
             if (view.IsCurrentCellInEditMode && view.CurrentCell.RowIndex == dataRows.Count)
                 view.EndEdit();
-            bool add = insertionChanged;
+            bool add = typedFields.Any(field => !string.IsNullOrEmpty(Convert.ToString(insertion.Cells[field].Value)));
             insertionBegun = false;
-            insertionChanged = false;
+            typedFields.Clear();
             if (add)
             {
                 DataRow row = CreateDataRow();
@@ -503,6 +503,9 @@ namespace Xceed.Grid
             object value = view.Rows[e.RowIndex].Cells[e.ColumnIndex].Value;
             if (value is DBNull)
                 value = column.DataType == typeof(string) ? string.Empty : null;
+            int number;
+            if (value is string && column.DataType == typeof(int) && int.TryParse((string)value, out number))
+                value = number;
             Row row = RowAt(e.RowIndex);
             DataRow dataRow = row as DataRow;
             InsertionRow insertion = row as InsertionRow;
@@ -519,8 +522,7 @@ namespace Xceed.Grid
                 cell.RaiseValueChanging(args);
                 cell.Value = args.NewValue;
                 ShowCellValue(insertion, cell);
-                if (!string.IsNullOrEmpty(Convert.ToString(args.NewValue)))
-                    insertionChanged = true;
+                typedFields.Add(column.FieldName);
             }
         }
 

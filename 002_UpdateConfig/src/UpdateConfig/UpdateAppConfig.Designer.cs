@@ -368,6 +368,8 @@ namespace UpdateConfig
             this.dataRowTemplate1.Height = 17;
             this.dataRowTemplate1.CellValueChanged += new System.EventHandler(this.dataRowTemplate1_CellValueChanged);
             this.columnManagerRow1.AllowColumnResize = true;
+            this.insertionRow1.Cells.Add(this.cellinsertionRow1column1);
+            this.insertionRow1.Cells.Add(this.cellinsertionRow1column2);
             this.insertionRow1.Height = 17;
             this.insertionRow1.EditBegun += new System.EventHandler(this.insertionRow1_EditBegun);
             // 
@@ -399,6 +401,8 @@ namespace UpdateConfig
             // 
             this.cellcolumnManagerRow1column2.BackgroundImageAlignment = ContentAlignment.MiddleCenter;
             this.cellinsertionRow1column1.ValueChanging += new ValueChangingEventHandler(this.cellinsertionRow1column1_ValueChanging);
+            this.cellinsertionRow1column1.Initialize("Process Name");
+            this.cellinsertionRow1column2.Initialize("Windows Title");
             this.cellinsertionRow1column2.ValueChanging += new ValueChangingEventHandler(this.cellinsertionRow1column2_ValueChanging);
             this.cellinsertionRow1column11.IdleValue = false;
             this.cellinsertionRow1column3.IdleValue = false;

@@ -1,0 +1,116 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Microsoft.Win32;
+using Xceed.Grid;
+
+namespace UpdateConfig.Tests
+{
+    /// <summary>Opens the configurator as its user does and works its controls; runs inside Ui.Run.</summary>
+    public static class Configurator
+    {
+        public const string ServiceName = "FENROTOR Process Monitor Service";
+        public const string SoftwareKey = @"SOFTWARE\FENROTOR World\FENROTOR Process Monitor Service";
+        public const string ServiceKey = @"SYSTEM\CurrentControlSet\Services\" + ServiceName;
+        public static readonly string ProcessesFile = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
+            + "/FENROTOR World/FENROTOR Process Monitor Service/Processes.xml";
+        public static readonly string ServiceConfig = Ui.Folder + ServiceName + ".exe.config";
+        public static readonly string OwnConfig = Ui.Folder + ServiceName + " Configurator.exe.config";
+        private static readonly string Shipped = Ui.Folder + "shipped/";
+
+        /// <summary>Not configured, no service, no Processes.xml, both config files as shipped.</summary>
+        public static void Fresh()
+        {
+            Registry.LocalMachine.DeleteSubKeyTree(@"SOFTWARE\FENROTOR World", false);
+            Registry.LocalMachine.DeleteSubKeyTree(ServiceKey, false);
+            StopService();
+            if (File.Exists(ProcessesFile))
+                File.Delete(ProcessesFile);
+            File.Copy(Shipped + "service.config", ServiceConfig, true);
+            File.Copy(Shipped + "own.config", OwnConfig, true);
+        }
+
+        public static UpdateAppConfig Open()
+        {
+            UpdateAppConfig form = new UpdateAppConfig();
+            form.Show();
+            Ui.Pump(300);
+            return form;
+        }
+
+        public static T Get<T>(Form form, string name) where T : Control
+        {
+            return Ui.Find<T>(form, name);
+        }
+
+        public static void Click(Form form, string button)
+        {
+            Get<Button>(form, button).PerformClick();
+            Ui.Pump(300);
+        }
+
+        public static DataGridView View(GridControl grid)
+        {
+            return (DataGridView)grid.Controls[0];
+        }
+
+        /// <summary>Types a value into a cell of the grid's view, as the user does, and ends the edit.</summary>
+        public static void Type(GridControl grid, int row, string field, object value)
+        {
+            DataGridView view = View(grid);
+            view.Focus();
+            view.CurrentCell = view[view.Columns[field].Index, row];
+            view.BeginEdit(true);
+            if (view.EditingControl is ComboBox)
+                ((ComboBox)view.EditingControl).SelectedValue = value;
+            else if (view.EditingControl != null)
+                view.EditingControl.Text = Convert.ToString(value);
+            else
+                view.CurrentCell.Value = value;
+            view.EndEdit();
+            Ui.Pump(100);
+        }
+
+        /// <summary>Presses Enter in the grid's view, which adds the row typed into its insertion row.</summary>
+        public static void Enter(GridControl grid)
+        {
+            MethodInfo key = typeof(DataGridView).GetMethod("ProcessDialogKey", BindingFlags.Instance | BindingFlags.NonPublic);
+            key.Invoke(View(grid), new object[] { Keys.Enter });
+            Ui.Pump(100);
+        }
+
+        public static void RegisterService()
+        {
+            Run(Ui.Folder + ServiceName + ".exe", "/install");
+        }
+
+        public static Process[] ServiceProcesses()
+        {
+            return Process.GetProcessesByName(ServiceName);
+        }
+
+        public static void StopService()
+        {
+            foreach (Process process in ServiceProcesses())
+            {
+                process.Kill();
+                process.WaitForExit();
+            }
+        }
+
+        public static void Run(string program, string arguments)
+        {
+            using (Process process = Process.Start(new ProcessStartInfo(program, arguments) { UseShellExecute = false }))
+                process.WaitForExit();
+        }
+
+        public static object Value(string key, string name)
+        {
+            using (RegistryKey registry = Registry.LocalMachine.OpenSubKey(key))
+                return registry == null ? null : registry.GetValue(name);
+        }
+    }
+}
