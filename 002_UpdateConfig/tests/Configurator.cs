@@ -82,6 +82,14 @@ namespace UpdateConfig.Tests
             Ui.Pump(100);
         }
 
+        /// <summary>Adds a process as its user does, through the insertion row of the processes grid.</summary>
+        public static void AddProcess(Form form, string name)
+        {
+            GridControl grid = Get<GridControl>(form, "gridSetProcesses");
+            Type(grid, grid.DataRows.Count, "Process Name", name);
+            Enter(grid);
+        }
+
         public static void RegisterService()
         {
             Run(Ui.Folder + ServiceName + ".exe", "/install");

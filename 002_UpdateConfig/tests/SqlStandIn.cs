@@ -25,7 +25,7 @@ namespace UpdateConfig.Tests
                 return;
             string data = Path.Combine(Path.GetTempPath(), "sql-stand-in-" + Process.GetCurrentProcess().Id);
             server = Process.Start(new ProcessStartInfo(Ui.Folder + "SqlServerStandIn.exe",
-                "--user " + User + " --password " + Password + " --data \"" + data + "\" \"" + Ui.Folder + "FlexReport.sql\"") { UseShellExecute = false });
+                "--user " + User + " --password " + Password + " --data \"" + data + "\" \"" + Ui.Folder + "FlexReport.sql\"") { UseShellExecute = false, RedirectStandardOutput = true });
             AppDomain.CurrentDomain.DomainUnload += delegate { server.Kill(); };
             for (int i = 0; i < 100; i++)
             {
