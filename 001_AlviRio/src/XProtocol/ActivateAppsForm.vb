@@ -68,20 +68,20 @@ Namespace XProtocol
 
         Private Sub btnActivate_Click(ByVal sender As Object, ByVal e As EventArgs)
             If lvProducts.SelectedItems.Count = 0 Then
-                MessageBoxShow("Select a product first.", Me)
+                MessageBox.Show(Me, "Select a product first.", MyPasswords.AlviRio_Name)
                 Exit Sub
             End If
             Dim key As Long
             If Not Long.TryParse(txtKey.Text.Trim(), key) Then
-                MessageBoxShow("The activation key is a number.", Me)
+                MessageBox.Show(Me, "The activation key is a number.", MyPasswords.AlviRio_Name)
                 Exit Sub
             End If
             Dim product As XElement = CType(lvProducts.SelectedItems(0).Tag, XElement)
             Dim this_license As License = License.NewLicense(New LicenseOptions With {.ProductName = product.@Name, .iCode = product.@Code, .ProductVersion = New Version}, MyPasswords.const_Password)
             If this_license.EnterActivationKey("", key) Then
-                MessageBoxShow(product.@Name & " is activated.", Me)
+                MessageBox.Show(Me, product.@Name & " is activated.", MyPasswords.AlviRio_Name)
             Else
-                MessageBoxShow("The activation key was refused.", Me)
+                MessageBox.Show(Me, "The activation key was refused.", MyPasswords.AlviRio_Name)
             End If
             LoadProducts()
         End Sub

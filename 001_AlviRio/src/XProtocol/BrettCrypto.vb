@@ -41,7 +41,7 @@ Namespace XProtocol
             If mError Is Nothing Then Exit Sub
             Dim message As String = mError
             mError = Nothing
-            MessageBoxShow(message)
+            MessageBox.Show(message, MyPasswords.AlviRio_Name)
         End Sub
 
         Private Shared Function CreateAes(ByVal password As String) As Aes
