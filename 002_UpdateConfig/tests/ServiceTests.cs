@@ -1,7 +1,5 @@
 using System;
 using System.Diagnostics;
-using System.Net.Sockets;
-using System.Threading;
 using System.Windows.Forms;
 using Xunit;
 using static UpdateConfig.Tests.Configurator;
@@ -25,22 +23,6 @@ namespace UpdateConfig.Tests
             return form;
         }
 
-        private static void WaitForPort(int port)
-        {
-            for (int i = 0; i < 50; i++)
-            {
-                try
-                {
-                    using (new TcpClient("localhost", port))
-                        return;
-                }
-                catch (SocketException)
-                {
-                    Thread.Sleep(100);
-                }
-            }
-        }
-
         [Fact]
         public void Start_test_and_stop_the_service()
         {
@@ -56,7 +38,7 @@ namespace UpdateConfig.Tests
             Assert.Single(ServiceProcesses());
             Assert.Equal(2, Value(ServiceKey, "Start"));
             Click(form, "btnTestConnection");
-            WaitForPort(int.Parse(Get<TextBox>(form, "txtPort").Text));
+            SqlStandIn.WaitForPort(int.Parse(Get<TextBox>(form, "txtPort").Text));
             Click(form, "btntestService");
             Click(form, "btnStopService");
             Assert.Equal(new[] { "Please start the service before testing the connection", "Started Successfully",
@@ -112,7 +94,7 @@ namespace UpdateConfig.Tests
             Fresh();
             RegisterService();
             new System.ServiceProcess.ServiceController { ServiceName = ServiceName }.Start();
-            WaitForPort(2005);
+            SqlStandIn.WaitForPort(2005);
             UpdateAppConfig form = new UpdateAppConfig();
             try
             {

@@ -27,19 +27,26 @@ namespace UpdateConfig.Tests
             server = Process.Start(new ProcessStartInfo(Ui.Folder + "SqlServerStandIn.exe",
                 "--user " + User + " --password " + Password + " --data \"" + data + "\" \"" + Ui.Folder + "FlexReport.sql\"") { UseShellExecute = false, RedirectStandardOutput = true });
             AppDomain.CurrentDomain.DomainUnload += delegate { server.Kill(); };
+            if (!WaitForPort(1433))
+                throw new TimeoutException("The SQL Server stand-in did not start.");
+        }
+
+        /// <summary>Waits up to ten seconds for a listener on a port of this machine.</summary>
+        public static bool WaitForPort(int port)
+        {
             for (int i = 0; i < 100; i++)
             {
                 try
                 {
-                    using (new TcpClient("localhost", 1433))
-                        return;
+                    using (new TcpClient("localhost", port))
+                        return true;
                 }
                 catch (SocketException)
                 {
                     Thread.Sleep(100);
                 }
             }
-            throw new TimeoutException("The SQL Server stand-in did not start.");
+            return false;
         }
 
         public static int Execute(string sql, string project)

@@ -53,7 +53,7 @@ Namespace XProtocol
         End Sub
 
         Private Shared Function StateText(ByVal product As XElement) As String
-            If product.@State = "Activated" Then Return "Activated"
+            If product.@State = License.ActivatedState Then Return License.ActivatedState
             Dim text As String
             If product.@FirstCheck Is Nothing Then
                 text = "Trial not started"
@@ -62,7 +62,7 @@ Namespace XProtocol
             Else
                 text = "Trial ended"
             End If
-            If product.@State = "Refused" Then text &= ", key refused"
+            If product.@State = License.RefusedState Then text &= ", key refused"
             Return text
         End Function
 

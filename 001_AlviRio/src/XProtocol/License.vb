@@ -13,8 +13,8 @@ Namespace XProtocol
     ''' </summary>
     Public Class License
 
-        Private Const ActivatedState As String = "Activated"
-        Private Const RefusedState As String = "Refused"
+        Friend Const ActivatedState As String = "Activated"
+        Friend Const RefusedState As String = "Refused"
         Private Const DateFormat As String = "yyyy-MM-dd"
 
         Public Shared Property TemporaryNoNotification As Boolean
