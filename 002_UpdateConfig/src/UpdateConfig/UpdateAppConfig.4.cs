@@ -15,7 +15,6 @@ using Xceed.Grid;
 using Xceed.Grid.Collections;
 using Xceed.Editors;
 
-
 namespace UpdateConfig
 {
     public partial class UpdateAppConfig : DevComponents.DotNetBar.Office2007Form
