@@ -4,7 +4,7 @@ Public Class NotificationTests
     <Fact>
     Public Sub A_click_on_the_update_alert_opens_the_update_view()
         Dim name As String = UniqueName("Updated")
-        License.NewLicense(New LicenseOptions With {.ProductName = name, .iCode = "U1", .AppPath = "/opt", .ProductVersion = New Version(4, 5)}, MyPasswords.const_Password)
+        AddProduct(name, "U1", New Version(4, 5))
         Ui.ClickAlert = True
         Ui.Run(Sub() md_Main.Main(New String() {"4.3", "ShowDesktopNotification", "", "New versions"}))
         Dim window As String = Assert.Single(Ui.Windows)
@@ -15,7 +15,7 @@ Public Class NotificationTests
     <Fact>
     Public Sub A_click_on_the_activation_alert_opens_the_window_for_its_app_alone()
         Dim name As String = UniqueName("Activate me")
-        License.NewLicense(New LicenseOptions With {.ProductName = name, .iCode = "V2", .AppPath = "/opt", .ProductVersion = New Version(1, 0)}, MyPasswords.const_Password)
+        AddProduct(name, "V2", New Version(1, 0))
         Ui.ClickAlert = True
         Ui.Run(Sub() md_Main.Main(New String() {"4.3", "ShowActivationNotification", "", "Please activate", name}))
         Dim window As String = Assert.Single(Ui.Windows)

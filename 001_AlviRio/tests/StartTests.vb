@@ -4,7 +4,7 @@ Public Class StartTests
     <Fact>
     Public Sub No_arguments_open_the_activate_apps_window_with_the_stored_products()
         Dim name As String = UniqueName("Listed")
-        License.NewLicense(New LicenseOptions With {.ProductName = name, .iCode = "C1", .AppPath = "/opt", .ProductVersion = New Version(2, 1)}, MyPasswords.const_Password)
+        AddProduct(name, "C1", New Version(2, 1))
         Ui.Run(Sub() md_Main.Main(New String() {}))
         Dim window As String = Assert.Single(Ui.Windows)
         Assert.StartsWith("AlviRio - Activate Apps: ", window)
@@ -14,7 +14,7 @@ Public Class StartTests
     <Fact>
     Public Sub A_key_entered_in_the_window_is_refused_and_recorded()
         Dim name As String = UniqueName("Keyed")
-        License.NewLicense(New LicenseOptions With {.ProductName = name, .iCode = "K1", .AppPath = "/opt", .ProductVersion = New Version(1, 0)}, MyPasswords.const_Password)
+        Dim keyed As License = AddProduct(name, "K1", New Version(1, 0))
         Ui.Run(Sub()
                    Dim window As New ActivateAppsForm(False, name)
                    window.Show()
@@ -23,7 +23,7 @@ Public Class StartTests
                End Sub)
         Assert.Equal({"The activation key was refused."}, Ui.Messages)
         Assert.Equal("Refused", Ui.Product(name).@State)
-        Assert.Equal("", License.NewLicense(New LicenseOptions With {.ProductName = name, .iCode = "K1"}, MyPasswords.const_Password).Licensed(False, False, True))
+        Assert.Equal("", keyed.Licensed(False, False, True))
     End Sub
 
     <Fact>

@@ -77,6 +77,11 @@ Public Module Ui
         store.Save(License.StorePath)
     End Sub
 
+    ''' <summary>Opens a product's licence as an application of it does, with its path and version.</summary>
+    Public Function AddProduct(ByVal name As String, ByVal code As String, ByVal version As Version) As License
+        Return License.NewLicense(New LicenseOptions With {.ProductName = name, .iCode = code, .AppPath = "/opt", .ProductVersion = version}, MyPasswords.const_Password)
+    End Function
+
     Public Function UniqueName(ByVal prefix As String) As String
         Return prefix & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function
