@@ -1,8 +1,8 @@
 using System;
 using System.Diagnostics;
+using System.Drawing;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using Microsoft.Win32;
 using Xceed.Grid;
@@ -74,12 +74,36 @@ namespace UpdateConfig.Tests
             Ui.Pump(100);
         }
 
-        /// <summary>Presses Enter in the grid's view, which adds the row typed into its insertion row.</summary>
-        public static void Enter(GridControl grid)
+        /// <summary>Presses keys (X key names) in the active window, as its user does.</summary>
+        public static void Press(string keys)
         {
-            MethodInfo key = typeof(DataGridView).GetMethod("ProcessDialogKey", BindingFlags.Instance | BindingFlags.NonPublic);
-            key.Invoke(View(grid), new object[] { Keys.Enter });
-            Ui.Pump(100);
+            Xdotool("key " + keys);
+        }
+
+        /// <summary>Moves the mouse pointer over a cell of the grid's view; column -1 is the row's selector.</summary>
+        public static void PointAt(GridControl grid, int row, int column)
+        {
+            Rectangle cell = View(grid).GetCellDisplayRectangle(column, row, true);
+            Point centre = View(grid).PointToScreen(new Point(cell.X + cell.Width / 2, cell.Y + cell.Height / 2));
+            Xdotool("mousemove " + centre.X + " " + centre.Y);
+        }
+
+        /// <summary>Clicks a cell of the grid's view with the mouse; column -1 is the row's selector.</summary>
+        public static void ClickCell(GridControl grid, int row, int column)
+        {
+            PointAt(grid, row, column);
+            Xdotool("click 1");
+        }
+
+        /// <summary>Sends pointer and key events through the X server with xdotool while the form handles its messages.</summary>
+        private static void Xdotool(string arguments)
+        {
+            using (Process process = Process.Start(new ProcessStartInfo("xdotool", arguments) { UseShellExecute = false }))
+            {
+                while (!process.HasExited)
+                    Ui.Pump(20);
+            }
+            Ui.Pump(300);
         }
 
         /// <summary>Adds a process as its user does, through the insertion row of the processes grid.</summary>
@@ -87,7 +111,7 @@ namespace UpdateConfig.Tests
         {
             GridControl grid = Get<GridControl>(form, "gridSetProcesses");
             Type(grid, grid.DataRows.Count, "Process Name", name);
-            Enter(grid);
+            Press("Return");
         }
 
         public static void RegisterService()

@@ -92,7 +92,7 @@ namespace UpdateConfig.Tests
             Assert.Contains("Bridge", projects.DataRows.Select(r => r.Cells[0].Value));
             string name = "Tunnel " + System.Guid.NewGuid().ToString("N").Substring(0, 6);
             Type(projects, projects.DataRows.Count, "column1", name);
-            Enter(projects);
+            Press("Return");
             Click(form, "btnConfigure");
             Assert.Equal(1, SqlStandIn.Execute("SELECT COUNT(*) FROM tblProjects WHERE Project=@Project", name));
             form.Close();

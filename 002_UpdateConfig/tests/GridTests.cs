@@ -29,7 +29,7 @@ namespace UpdateConfig.Tests
             GridControl grid = Get<GridControl>(Open(), "gridSetProcesses");
             Type(grid, 0, "Process Name", "notepad");
             Type(grid, 0, "Process Description", "Editor");
-            Enter(grid);
+            Press("Return");
             Assert.Equal(1, grid.DataRows.Count);
             DataRow row = grid.DataRows[0];
             Assert.Equal("notepad", row.Cells["Process Name"].Value);
@@ -55,7 +55,7 @@ namespace UpdateConfig.Tests
             Type(grid, 0, "Windows Title", "Report");
             Type(grid, 0, "Windows Title", "");
             Assert.Contains("The cell should not be empty. Please enter a value", Balloons());
-            Enter(grid);
+            Press("Return");
             Assert.Equal(0, grid.DataRows.Count);
         }
 
@@ -106,12 +106,10 @@ namespace UpdateConfig.Tests
                 row.Cells["Process Name"].Value = name;
                 row.EndEdit();
             }
-            DataGridView view = View(grid);
-            view.CurrentCell = view[0, 1];
-            typeof(Control).GetMethod("OnKeyDown", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(view, new object[] { new KeyEventArgs(Keys.Delete) });
+            ClickCell(grid, 1, -1);
+            Press("Delete");
             Assert.Equal(new object[] { "a", "c", "d" }, grid.DataRows.Select(r => r.Cells[0].Value));
-            view.ClearSelection();
-            view.Rows[2].Selected = true;
+            ClickCell(grid, 2, -1);
             Click(form, "btnDeleteSelectedRecord");
             Assert.Equal(new object[] { "a", "c" }, grid.DataRows.Select(r => r.Cells[0].Value));
             Click(form, "btnClearGrid");
@@ -131,11 +129,10 @@ namespace UpdateConfig.Tests
             GridControl grid = Get<GridControl>(form, "gridSetProcesses");
             grid.DataRows.AddNew().EndEdit();
             ToolTip tip = (ToolTip)typeof(UpdateAppConfig).GetField("toolTip1", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form);
-            MethodInfo enter = typeof(DataGridView).GetMethod("OnCellMouseEnter", BindingFlags.Instance | BindingFlags.NonPublic);
             DataGridView view = View(grid);
-            enter.Invoke(view, new object[] { new DataGridViewCellEventArgs(view.Columns["Windows Title"].Index, 0) });
+            PointAt(grid, 0, view.Columns["Windows Title"].Index);
             Assert.Equal("Add part of the title that needs to be in the Windows Title", tip.GetToolTip(grid));
-            enter.Invoke(view, new object[] { new DataGridViewCellEventArgs(view.Columns["Process Name"].Index, 0) });
+            PointAt(grid, 0, view.Columns["Process Name"].Index);
             Assert.StartsWith("Process Name as it appears", tip.GetToolTip(grid));
         }
 
@@ -178,9 +175,9 @@ namespace UpdateConfig.Tests
             Assert.Equal(48, times.Rows.Count);
             Assert.Equal("00:00", times.Rows[0][0]);
             Assert.Equal("23:30", times.Rows[47][0]);
-            Type(grid, 0, "column1", "07:30");
-            Enter(grid);
-            Assert.Equal("07:30", grid.DataRows[0].Cells[0].Value);
+            ClickCell(grid, 0, 0);
+            Press("Down Down Down Return");
+            Assert.Equal("01:30", grid.DataRows[0].Cells[0].Value);
         }
     }
 }

@@ -76,7 +76,7 @@ namespace DevComponents.DotNetBar.Controls
     /// </summary>
     public class GroupPanel : Panel
     {
-        private readonly Panel content = new Panel { Dock = DockStyle.Fill, BackColor = Color.Transparent };
+        private readonly Panel content = new ContentPanel { Dock = DockStyle.Fill, BackColor = Color.Transparent };
         private readonly ElementStyle style = new ElementStyle();
         private readonly ElementStyle styleMouseDown = new ElementStyle();
         private readonly ElementStyle styleMouseOver = new ElementStyle();
@@ -128,6 +128,27 @@ namespace DevComponents.DotNetBar.Controls
             }
             TextRenderer.DrawText(e.Graphics, Text, Font, new Rectangle(4, 0, Width - 8, captionHeight),
                 Color.FromArgb(21, 66, 139), TextFormatFlags.Left | TextFormatFlags.VerticalCenter);
+        }
+
+        /// <summary>
+        /// The inner panel. The designer's code adds the children before it sizes the group, and the form
+        /// scales them all later: until the panel is shown its children keep the places they are given, and
+        /// their anchors are measured then, against its size at that time.
+        /// </summary>
+        private class ContentPanel : Panel
+        {
+            protected override void OnLayout(LayoutEventArgs levent)
+            {
+                if (IsHandleCreated)
+                    base.OnLayout(levent);
+            }
+
+            protected override void OnHandleCreated(EventArgs e)
+            {
+                SuspendLayout();
+                ResumeLayout(false);
+                base.OnHandleCreated(e);
+            }
         }
 
         private class GroupControls : ControlCollection

@@ -591,6 +591,15 @@ namespace Xceed.Grid
                 return;
             comboBox.SelectionChangeCommitted -= OnComboBoxPicked;
             comboBox.SelectionChangeCommitted += OnComboBoxPicked;
+            comboBox.KeyDown -= OnComboBoxKeyDown;
+            comboBox.KeyDown += OnComboBoxKeyDown;
+        }
+
+        /// <summary>Mono's drop-down list keeps Enter to itself: Enter adds a picked value as it adds a typed one.</summary>
+        private void OnComboBoxKeyDown(object sender, KeyEventArgs e)
+        {
+            if (e.KeyData == Keys.Enter)
+                e.Handled = view.AddInsertionRow();
         }
 
         /// <summary>A value picked from a drop-down list is taken at once.</summary>
@@ -620,22 +629,57 @@ namespace Xceed.Utils
             this.grid = grid;
         }
 
+        /// <summary>
+        /// A click on a row selector makes its row the current row, selected, with no cell being edited,
+        /// as it does in the grid (Mono's view leaves the current cell where it was).
+        /// </summary>
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            base.OnMouseDown(e);
+            HitTestInfo hit = HitTest(e.X, e.Y);
+            DataGridViewCell first = hit.Type != DataGridViewHitTestType.RowHeader ? null
+                : Rows[hit.RowIndex].Cells.Cast<DataGridViewCell>().FirstOrDefault(c => c.Visible);
+            if (first == null)
+                return;
+            DataGridViewEditMode editMode = EditMode;
+            EditMode = DataGridViewEditMode.EditProgrammatically;
+            try
+            {
+                EndEdit();
+                CurrentCell = first;
+            }
+            finally
+            {
+                EditMode = editMode;
+            }
+            ClearSelection();
+            Rows[hit.RowIndex].Selected = true;
+        }
+
         protected override void OnKeyDown(KeyEventArgs e)
         {
             grid.RaiseKeyDown(e);
+            if (!e.Handled && e.KeyData == Keys.Enter)
+                e.Handled = AddInsertionRow();
             if (!e.Handled)
                 base.OnKeyDown(e);
         }
 
         protected override bool ProcessDialogKey(Keys keyData)
         {
-            if (keyData == Keys.Enter && CurrentCell != null && CurrentCell.RowIndex == RowCount - 1)
-            {
-                EndEdit();
-                grid.CommitInsertionRow();
+            if (keyData == Keys.Enter && AddInsertionRow())
                 return true;
-            }
             return base.ProcessDialogKey(keyData);
+        }
+
+        /// <summary>Adds the row typed or picked into the insertion row, when the current cell lies in that row.</summary>
+        internal bool AddInsertionRow()
+        {
+            if (CurrentCell == null || CurrentCell.RowIndex != RowCount - 1)
+                return false;
+            EndEdit();
+            grid.CommitInsertionRow();
+            return true;
         }
     }
 }
