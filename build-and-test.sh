@@ -1,7 +1,8 @@
 #!/usr/bin/env bash
 # Builds both programs, the stand-ins in stubs/ and the tests, then runs all tests under Mono
 # (under xvfb-run where there is no display). The tests use a registry and a licence store of
-# their own, and start the SQL Server and service stand-ins themselves (port 1433 must be free).
+# their own, and start the SQL Server and service stand-ins themselves and end them when they are done
+# (port 1433 must be free).
 set -u
 cd "$(dirname "$0")"
 dotnet build All.slnx -nologo -v quiet || exit 1
@@ -13,6 +14,4 @@ status=0
 for tests in 001_AlviRio/tests/bin/Debug/net48/AlviRio.Tests.dll 002_UpdateConfig/tests/bin/Debug/net48/UpdateConfig.Tests.dll; do
     display mono "$runner" "$tests" -nologo -noshadow || status=1
 done
-pkill -f SqlServerStandIn.exe
-pkill -f "FENROTOR Process Monitor Service.exe"
 exit $status

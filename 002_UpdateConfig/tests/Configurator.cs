@@ -119,9 +119,25 @@ namespace UpdateConfig.Tests
             Run(Ui.Folder + ServiceName + ".exe", "/install");
         }
 
+        /// <summary>The service stand-in's processes that this test run started, itself or through the configurator.</summary>
         public static Process[] ServiceProcesses()
         {
-            return Process.GetProcessesByName(ServiceName);
+            int self = Process.GetCurrentProcess().Id;
+            return Process.GetProcessesByName(ServiceName).Where(p => ParentId(p) == self).ToArray();
+        }
+
+        /// <summary>The parent's id from /proc/ID/stat ("id (name) state parent ..."); 0 once the process is gone.</summary>
+        private static int ParentId(Process process)
+        {
+            try
+            {
+                string stat = File.ReadAllText("/proc/" + process.Id + "/stat");
+                return int.Parse(stat.Substring(stat.LastIndexOf(')') + 2).Split(' ')[1]);
+            }
+            catch (IOException)
+            {
+                return 0;
+            }
         }
 
         public static void StopService()

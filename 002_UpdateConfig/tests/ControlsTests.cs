@@ -6,6 +6,7 @@ using Xunit;
 namespace UpdateConfig.Tests
 {
     /// <summary>The program's own controls build and draw.</summary>
+    [Collection(StandIns.Name)]
     public class ControlsTests
     {
         private static Bitmap Draw(Control control)

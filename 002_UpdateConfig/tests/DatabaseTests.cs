@@ -8,6 +8,7 @@ using static UpdateConfig.Tests.Configurator;
 namespace UpdateConfig.Tests
 {
     /// <summary>U5, U7, U10: the SQL Server list, the connection test and the project list, against the SQL Server stand-in.</summary>
+    [Collection(StandIns.Name)]
     public class DatabaseTests
     {
         /// <summary>A fresh configurator with SQL authentication set to the stand-in's user.</summary>

@@ -24,6 +24,19 @@ namespace UpdateConfig.Tests
 
         public static string Folder { get { return AppDomain.CurrentDomain.BaseDirectory; } }
 
+        /// <summary>Ends the stand-in processes that the tests started, in the domain that holds them.</summary>
+        public static void EndStandIns()
+        {
+            if (domain != null)
+                domain.DoCallBack(EndStandInsInDomain);
+        }
+
+        private static void EndStandInsInDomain()
+        {
+            SqlStandIn.Stop();
+            Configurator.StopService();
+        }
+
         public static void Run(Action action)
         {
             if (domain == null)
@@ -110,6 +123,18 @@ namespace UpdateConfig.Tests
         public static T Find<T>(Control root, string name) where T : Control
         {
             return (T)root.Controls.Find(name, true)[0];
+        }
+    }
+
+    /// <summary>Every test class shares it; when the run is over, it ends the stand-ins that the tests started.</summary>
+    [CollectionDefinition(Name)]
+    public class StandIns : ICollectionFixture<StandIns>, IDisposable
+    {
+        public const string Name = "Stand-ins";
+
+        public void Dispose()
+        {
+            Ui.EndStandIns();
         }
     }
 }

@@ -26,9 +26,18 @@ namespace UpdateConfig.Tests
             string data = Path.Combine(Path.GetTempPath(), "sql-stand-in-" + Process.GetCurrentProcess().Id);
             server = Process.Start(new ProcessStartInfo(Ui.Folder + "SqlServerStandIn.exe",
                 "--user " + User + " --password " + Password + " --data \"" + data + "\" \"" + Ui.Folder + "FlexReport.sql\"") { UseShellExecute = false, RedirectStandardOutput = true });
-            AppDomain.CurrentDomain.DomainUnload += delegate { server.Kill(); };
             if (!WaitForPort(1433))
                 throw new TimeoutException("The SQL Server stand-in did not start.");
+        }
+
+        /// <summary>Ends the stand-in that Start started.</summary>
+        public static void Stop()
+        {
+            if (server == null)
+                return;
+            server.Kill();
+            server.WaitForExit();
+            server = null;
         }
 
         /// <summary>Waits up to ten seconds for a listener on a port of this machine.</summary>
