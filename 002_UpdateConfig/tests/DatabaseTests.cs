@@ -1,3 +1,5 @@
+using System;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using Microsoft.Win32;
@@ -7,7 +9,7 @@ using static UpdateConfig.Tests.Configurator;
 
 namespace UpdateConfig.Tests
 {
-    /// <summary>U5, U7, U10: the SQL Server list, the connection test and the project list, against the SQL Server stand-in.</summary>
+    /// <summary>U5, U7, U10: the SQL Server list, the connection test and the project list, against the SQL Server stand-in and an Access database file.</summary>
     [Collection(StandIns.Name)]
     public class DatabaseTests
     {
@@ -100,6 +102,42 @@ namespace UpdateConfig.Tests
 
             UpdateAppConfig reopened = Open();
             Assert.Contains(name, Get<GridControl>(reopened, "gridProjectList").DataRows.Select(r => r.Cells[0].Value));
+        }
+    
+        [Fact]
+        public void Access_database_file_answers_the_connection_test_and_keeps_the_project_list()
+        {
+            Ui.Run(AccessDatabase);
+        }
+
+        private static void AccessDatabase()
+        {
+            string database = Path.Combine(Path.GetTempPath(), "flex-" + Guid.NewGuid().ToString("N") + ".mdb");
+            Run("sh", "-c \"sed 's/INT IDENTITY(1,1) PRIMARY KEY/INTEGER PRIMARY KEY AUTOINCREMENT/' '" + Ui.Folder + "FlexReport.sql' | sqlite3 " + database + "\"");
+            Fresh();
+            UpdateAppConfig form = Open();
+            AddProcess(form, "notepad");
+            Get<CheckBox>(form, "rdoAccess").Checked = true;
+            Get<TextBox>(form, "txtmdbPath").Text = database + ".missing";
+            Click(form, "btnConfigure");
+            Ui.Messages.Clear();
+            Click(form, "btnTestConnection");
+            Assert.Contains(database + ".missing", Assert.Single(Ui.Messages));
+            Assert.False(File.Exists(database + ".missing"));
+
+            Get<TextBox>(form, "txtmdbPath").Text = database;
+            Click(form, "btnConfigure");
+            Ui.Messages.Clear();
+            Click(form, "btnTestConnection");
+            Assert.Equal(new[] { "Database Connection Succeeded." }, Ui.Messages);
+            Get<CheckBox>(form, "ckBProjectListOption").Checked = true;
+            Type(Get<GridControl>(form, "gridProjectList"), 0, "column1", "Tunnel");
+            Press("Return");
+            Click(form, "btnConfigure");
+            form.Close();
+
+            Assert.Equal(new object[] { "Tunnel" }, Get<GridControl>(Open(), "gridProjectList").DataRows.Select(r => r.Cells[0].Value));
+            File.Delete(database);
         }
     }
 }
