@@ -24,6 +24,14 @@ namespace UpdateConfig.Tests
             return form;
         }
 
+        /// <summary>Configures, then tests the database connection, keeping only the test's messages.</summary>
+        private static void ConfigureAndTestConnection(UpdateAppConfig form)
+        {
+            Click(form, "btnConfigure");
+            Ui.Messages.Clear();
+            Click(form, "btnTestConnection");
+        }
+
         [Fact]
         public void Refresh_lists_the_server_and_connect_lists_its_databases()
         {
@@ -53,15 +61,11 @@ namespace UpdateConfig.Tests
         {
             UpdateAppConfig form = OpenWithSqlLogin(SqlStandIn.Password);
             AddProcess(form, "notepad");
-            Click(form, "btnConfigure");
-            Ui.Messages.Clear();
-            Click(form, "btnTestConnection");
+            ConfigureAndTestConnection(form);
             Assert.Equal(new[] { "Database Connection Succeeded" }, Ui.Messages);
 
             Get<TextBox>(form, "txtPassword").Text = "wrong";
-            Click(form, "btnConfigure");
-            Ui.Messages.Clear();
-            Click(form, "btnTestConnection");
+            ConfigureAndTestConnection(form);
             Assert.StartsWith("Login failed for user 'sa'.", Assert.Single(Ui.Messages));
         }
 
@@ -103,7 +107,7 @@ namespace UpdateConfig.Tests
             UpdateAppConfig reopened = Open();
             Assert.Contains(name, Get<GridControl>(reopened, "gridProjectList").DataRows.Select(r => r.Cells[0].Value));
         }
-    
+
         [Fact]
         public void Access_database_file_answers_the_connection_test_and_keeps_the_project_list()
         {
@@ -119,16 +123,12 @@ namespace UpdateConfig.Tests
             AddProcess(form, "notepad");
             Get<CheckBox>(form, "rdoAccess").Checked = true;
             Get<TextBox>(form, "txtmdbPath").Text = database + ".missing";
-            Click(form, "btnConfigure");
-            Ui.Messages.Clear();
-            Click(form, "btnTestConnection");
+            ConfigureAndTestConnection(form);
             Assert.Contains(database + ".missing", Assert.Single(Ui.Messages));
             Assert.False(File.Exists(database + ".missing"));
 
             Get<TextBox>(form, "txtmdbPath").Text = database;
-            Click(form, "btnConfigure");
-            Ui.Messages.Clear();
-            Click(form, "btnTestConnection");
+            ConfigureAndTestConnection(form);
             Assert.Equal(new[] { "Database Connection Succeeded." }, Ui.Messages);
             Get<CheckBox>(form, "ckBProjectListOption").Checked = true;
             Type(Get<GridControl>(form, "gridProjectList"), 0, "column1", "Tunnel");
