@@ -48,6 +48,9 @@ Public Class frmInvisible
         Me.Location = New Point(screenX - Me.Width * 2, screenY - Me.Height * 2)
 
     End Sub
+    Private Sub frmInvisible_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        RemoveHandler DevComponents.DotNetBar.Controls.DesktopAlert.AlertClosed, AddressOf AlertClosedEventHandler
+    End Sub
     Private Sub AlertClosedEventHandler(sender As Object, args As DevComponents.DotNetBar.Controls.AlertClosedEventArgs)
         ' Let the top form closed
         Me.Hide()

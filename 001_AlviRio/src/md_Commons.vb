@@ -73,6 +73,11 @@ Module md_Commons
                 Return False
             End If
         Next
+        For Each l In tcpIpInfo.GetActiveTcpListeners
+            If l.Port = PortNumber Then
+                Return False
+            End If
+        Next
         Return True
     End Function
 

@@ -147,6 +147,7 @@ Friend Class md_Main_3
                 License.TemporaryNoNotification = False
             End If
         End With
+        Form.Dispose()
     End Sub
 
 End Class
