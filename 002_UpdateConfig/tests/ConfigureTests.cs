@@ -36,7 +36,8 @@ namespace UpdateConfig.Tests
             UpdateAppConfig form = Open();
             GridControl processes = Get<GridControl>(form, "gridSetProcesses");
             DataRow row = processes.DataRows.AddNew();
-            row.Cells["Process Name"].Value = "notepad.exe";
+            row.Cells["Process Name"].Value = "R&D's notepad.exe";
+            row.Cells["Windows Title"].Value = "Tom & Jerry's";
             row.Cells["Project"].Value = true;
             row.Cells["Use Title"].Value = false;
             row.Cells["Idle Time Timeout"].Value = "90";
@@ -51,7 +52,8 @@ namespace UpdateConfig.Tests
 
             Assert.Contains("Configured Successfully. Currently Running On Port: 2030 ", Ui.Messages);
             XmlDocument list = Load(ProcessesFile);
-            Assert.Equal("notepad", Select(list, "/ProcessList/Process/ProcessName"));
+            Assert.Equal("R&D's notepad", Select(list, "/ProcessList/Process/ProcessName"));
+            Assert.Equal("Tom & Jerry's", Select(list, "/ProcessList/Process/ProcessTitleName"));
             Assert.Equal("True", Select(list, "/ProcessList/Process/ProjectOption"));
             Assert.Equal("01:30:00", Select(list, "/ProcessList/Process/IdleTimeTimeout"));
             Assert.Equal("True", Select(list, "/ProcessList/UpdationTimeCheck"));

@@ -99,14 +99,6 @@ namespace UpdateConfig
                                 {
                                     strProcessName = strProcessName.Replace(".EXE", string.Empty);
                                 }
-                                if (strProcessName.Contains("&"))
-                                {
-                                    strProcessName = strProcessName.Replace("&", "&amp;");
-                                }
-                                if (strProcessName.Contains("'"))
-                                {
-                                    strProcessName = strProcessName.Replace("'", "&apos;");
-                                }
                                 if (strProcessName.Contains("\\") && !strProcessName.Contains("*"))
                                 {
                                     strProcessName = Environment.ExpandEnvironmentVariables(strProcessName);
@@ -132,14 +124,6 @@ namespace UpdateConfig
                                     else if (strProcessTitle.Contains(".EXE"))
                                     {
                                         strProcessTitle = strProcessTitle.Replace(".EXE", string.Empty);
-                                    }
-                                    if (strProcessTitle.Contains("&"))
-                                    {
-                                        strProcessTitle = strProcessTitle.Replace("&", "&amp;");
-                                    }
-                                    if (strProcessTitle.Contains("'"))
-                                    {
-                                        strProcessTitle = strProcessTitle.Replace("'", "&apos;");
                                     }
                                     if (strProcessTitle.Contains("\\") && !strProcessTitle.Contains("*"))
                                     {

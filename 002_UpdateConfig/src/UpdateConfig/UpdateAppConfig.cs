@@ -620,8 +620,9 @@ namespace UpdateConfig
                     // Resolution order: an existing file is kept. A missing file whose path
                     // contains "Program Files" has its first two segments rebased onto this
                     // machine's Program Files folder, so "D:\Program Files (x86)\A\B.mdb" becomes
-                    // "<ProgramFiles>\A\B.mdb". Any other path is kept as is, and an empty one
-                    // becomes the default path.
+                    // "<ProgramFiles>\A\B.mdb", and the default path is taken when that file is
+                    // missing too. Any other path is kept as is, and an empty one becomes the
+                    // default path.
                     if (!string.IsNullOrEmpty(DbAccessPath))
                     {
                         if (File.Exists(DbAccessPath))
@@ -645,7 +646,7 @@ namespace UpdateConfig
                             }
                             else
                             {
-                                txtmdbPath.Text = strDefaultPath;
+                                DbAccessPath = strDefaultPath;
                             }
                         }
                         else
@@ -657,8 +658,7 @@ namespace UpdateConfig
                     {
                         DbAccessPath = strDefaultPath;
                     }
-                    // The box always ends with DbAccessPath. This overwrites whatever the branches
-                    // above wrote into txtmdbPath.
+                    // The box always ends with DbAccessPath, which each branch above has set.
                     txtmdbPath.Text = DbAccessPath;
                 }
                 //---SQL Default Read---

@@ -303,7 +303,7 @@ namespace UpdateConfig
                     }
                 }
 
-                saveConfigDoc(cfgDoc, AppDomain.CurrentDomain.BaseDirectory + foldername + "FENROTOR Process Monitor Service.exe.config");
+                saveConfigDoc(cfgDoc, AppDomain.CurrentDomain.BaseDirectory + "FENROTOR Process Monitor Service.exe.config");
                 return true;
             }
             catch
