@@ -521,6 +521,7 @@ namespace UpdateConfig
                             _connectionString = xmlnode.Attributes["connectionString"].Value;
                             SqlConnection myConnection = new SqlConnection(_connectionString);
                             myConnection.Open();
+                            myConnection.Close();
 
                             MessageBoxEx.Show(this, "Database Connection Succeeded", "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
                             blnConfigure = true;
@@ -542,6 +543,7 @@ namespace UpdateConfig
                             _connectionString = xmlnode.Attributes["connectionString"].Value;
                             OleDbConnection myConnectiondb = new OleDbConnection(_connectionString);
                             myConnectiondb.Open();
+                            myConnectiondb.Close();
 
                             MessageBoxEx.Show(this,"Database Connection Succeeded.", "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
                             blnConfigure = true;
@@ -565,6 +567,7 @@ namespace UpdateConfig
                             _connectionString = xmlnode.Attributes["connectionString"].Value;
                             SqlConnection myConnection = new SqlConnection(_connectionString);
                             myConnection.Open();
+                            myConnection.Close();
 
                             MessageBoxEx.Show(this, "Database Connection Succeeded", "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
                             blnConfigure = true;

@@ -365,6 +365,7 @@ namespace UpdateConfig
                 }
             catch
                 {
+                this.Cursor = Cursors.Default;
                 }
             }
         private void btnConnectServer_Click(object sender, EventArgs e)
@@ -375,6 +376,7 @@ namespace UpdateConfig
                 if (cmbDataServer.Text == string.Empty)
                     {
                     MessageBoxEx.Show("Please select Server Name");
+                    this.Cursor = Cursors.Default;
                     return;
                     }
                 string strSqlStr = string.Empty;
@@ -399,6 +401,8 @@ namespace UpdateConfig
                 SqlDataReader dreader = dbcommand.ExecuteReader();
                 while (dreader.Read())
                     { cmbDBName.Items.Add(dreader["name"].ToString()); }
+                dreader.Close();
+                dbconnection.Close();
                 
                 if (cmbDBName.Items.Count > 0)
                     { cmbDBName.SelectedIndex = 0; }
@@ -558,6 +562,7 @@ namespace UpdateConfig
                         }
                     catch
                         {
+                        objACCSqlCon.Close();
                         MessageBoxEx.Show(this, "Connected data base not contain the project list('tblProjects') table. This time configurator will disable the project list option.", "FENROTOR FlexReport", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                         ckBProjectListOption.Checked = false;
                         dtbltemp = new DataTable();
@@ -586,6 +591,7 @@ namespace UpdateConfig
                         }
                     catch
                         {
+                        objdbSqlCon.Close();
                         MessageBoxEx.Show(this, "Connected data base not contain the project list('tblProjects') table. This time configurator will disable the project list option.", "FENROTOR FlexReport", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                         ckBProjectListOption.Checked = false;
                         dtbltemp = new DataTable();

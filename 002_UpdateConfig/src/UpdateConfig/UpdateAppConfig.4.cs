@@ -70,6 +70,7 @@ namespace UpdateConfig
                 if (setting != null)
                 {
                     strConfiguredOrNot = setting.GetValue("Configure").ToString();
+                    setting.Close();
                 }
 
 
@@ -183,6 +184,7 @@ namespace UpdateConfig
 
                 RegistryKey storeValue = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\FENROTOR World\FENROTOR Process Monitor Service\ServicePriority");
                 storeValue.SetValue("iProcPriority", iProcPriority);
+                storeValue.Close();
             }
             catch (Exception e)
             {
@@ -387,6 +389,7 @@ namespace UpdateConfig
                     bool blnCPUVal = Int32.TryParse(row.Cells["CPU"].Value.ToString().Trim(), out cpuvalue);
                     if (!blnCPUVal)
                     {
+                        row.Cells["CPU"].Value = null;
                         BalloonTip balloon = new BalloonTip();
                         balloon.AutoCloseTimeOut = 5;
                         balloon.SetBalloonText(gridSetProcesses, "The cell should be numeric. Please enter a numeric value.");

@@ -239,6 +239,7 @@ namespace UpdateConfig
                     // If the key exists but holds no "Configure" value, ToString throws. The outer
                     // catch then skips the rest of the constructor, so both boxes stay blank.
                     strConfiguredOrNot = Proprity.GetValue("Configure").ToString();
+                    Proprity.Close();
                 }
                 else
                 {
@@ -259,12 +260,11 @@ namespace UpdateConfig
                         XmlNode node = xmldoc.SelectSingleNode("//applicationSettings/RenvaZo.Properties.Settings/setting/value");
                         if (node != null)
                         {
-                            // Both branches start reading at index 7. In this branch the host text
-                            // runs to the first '/' at or after index 7; in the other it runs to
-                            // the first ':'.
+                            // Both branches start reading at index 7, and the host text runs to the
+                            // first ':' at or after index 7.
                             if (node.InnerXml.Contains("FENROTORProcessService/"))
                             {
-                                _ipAddress = node.InnerXml.Substring(7, node.InnerXml.IndexOf("/", 7) - 7);
+                                _ipAddress = node.InnerXml.Substring(7, node.InnerXml.IndexOf(":", 7) - 7);
                                 // Always takes exactly four characters after the first ':' at or
                                 // after index 7. For example, ":2005/..." gives "2005".
                                 _portNumber = node.InnerXml.Substring(node.InnerXml.IndexOf(":", 7) + 1, 4);
@@ -297,6 +297,7 @@ namespace UpdateConfig
                             {
                                 //check is port is available
                                 tcpclient.Connect(_ipAddress, i);
+                                tcpclient.Close();
                             }
                             catch
                             {
@@ -392,6 +393,7 @@ namespace UpdateConfig
                     //by default this is current version
                     Microsoft.Win32.RegistryKey localSoftwareKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SOFTWARE\FENROTOR World\FENROTOR Process Monitor Service\ServiceVersion");
                     localSoftwareKey.SetValue("Version", Application.ProductVersion);
+                    localSoftwareKey.Close();
                 }
                 else
                 {
@@ -537,6 +539,7 @@ namespace UpdateConfig
                 if (ServiceName != null)
                 {
                     intStartupValue = System.Convert.ToInt32(ServiceName.GetValue("Start"));
+                    ServiceName.Close();
                 }
 
 
@@ -610,6 +613,7 @@ namespace UpdateConfig
                             {
                                 DbAccessPath = txtmdbPath.Text;
                             }
+                            Proprity.Close();
                         }
                         else
                         {
@@ -693,6 +697,7 @@ namespace UpdateConfig
                 {
                     // convert to integer
                     iProcPriority = System.Convert.ToInt32(FENROTORProcProrityKey.GetValue("iProcPriority"));
+                    FENROTORProcProrityKey.Close();
                     if (iProcPriority >= 0 && iProcPriority < 4)
                     {
                         cmbProcessPriority.SelectedIndex = iProcPriority;
@@ -722,6 +727,7 @@ namespace UpdateConfig
                     catch
                     {
                     }
+                    UsageTimeOnlyProrityKey.Close();
                 }
 
                 // The handler is called directly, so whatever it sets up follows the current state
@@ -739,6 +745,7 @@ namespace UpdateConfig
                     catch
                     {
                     }
+                    FENROTOR_CPUKey.Close();
                 }
 
                 chkCPU_CheckedChanged(sender, e);

@@ -180,6 +180,7 @@ namespace UpdateConfig
                     e.Graphics.SmoothingMode = oldSmoothingMode;
                 }
             }
+            path.Dispose();
 
             base.OnPaint( e );
         }

@@ -254,6 +254,7 @@ namespace UpdateConfig
         {
             e.Graphics.EndContainer(cont);
         }
+        pPath.Dispose();
         // Base.OnPaint (e)
         base.OnPaint(e);
     }

@@ -362,7 +362,7 @@ namespace UpdateConfig
                 
                 foreach (XmlNode xNode in node)
                 {
-                    if (xNode.Attributes["name"].Value == "ConnectionStringServer")
+                    if (xNode.Attributes?["name"]?.Value == "ConnectionStringServer")
                     {
                         xNode.Attributes["connectionString"].Value = cs;
                     }
@@ -380,7 +380,7 @@ namespace UpdateConfig
 
                 foreach (XmlNode xNode in node)
                 {
-                    if (xNode.Attributes["name"].Value == "Connectionstring")
+                    if (xNode.Attributes?["name"]?.Value == "Connectionstring")
                     {
                         xNode.Attributes["connectionString"].Value = cs;
                     }
@@ -406,7 +406,7 @@ namespace UpdateConfig
             cs = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + mdbPath;
             foreach (XmlNode xNode in node)
             {
-                if (xNode.Attributes["name"].Value == "ConnectionstringAccess")
+                if (xNode.Attributes?["name"]?.Value == "ConnectionstringAccess")
                 {
                     xNode.Attributes["connectionString"].Value = cs;
                 }
@@ -430,7 +430,7 @@ namespace UpdateConfig
 
             foreach (XmlNode xNode in node)
             {
-                if (xNode.Attributes["name"].Value == strKey)
+                if (xNode.Attributes?["name"]?.Value == strKey)
                 {
                     return true;
                 }
@@ -444,7 +444,7 @@ namespace UpdateConfig
             cfgDoc.XmlResolver = null;
             System.Collections.ArrayList ServList = new System.Collections.ArrayList();
             //Load the file containing the services
-            cfgDoc.Load("Services.Xml");
+            cfgDoc.Load(AppDomain.CurrentDomain.BaseDirectory + "Services.Xml");
             node = cfgDoc.SelectSingleNode("//Services");
             if (node == null)
             {
@@ -480,13 +480,13 @@ namespace UpdateConfig
             {
                 foreach (XmlNode xNode in node)
                 {
-                    if (xNode.Attributes["name"].Value == "ConnectionstringAccess")
+                    if (xNode.Attributes?["name"]?.Value == "ConnectionstringAccess")
                     {
                         string[] arrayValues = xNode.Attributes["connectionString"].Value.Split(';');
                         string[] ThirdValue = arrayValues[1].ToString().Split('=');
                         strThird = ThirdValue[1].ToString();
                     }
-                    else if (xNode.Attributes["name"].Value == "ConnectionStringServer") //Sql Server
+                    else if (xNode.Attributes?["name"]?.Value == "ConnectionStringServer") //Sql Server
                     {
                         string[] arrayValues = xNode.Attributes["connectionString"].Value.Split(';');
 
@@ -499,7 +499,7 @@ namespace UpdateConfig
                         string[] SQlUserVal = arrayValues[2].ToString().Split('='); //User ID
                         strSqlUserId = SQlUserVal[1].ToString();
 
-                        string[] SQlPassVal = arrayValues[3].ToString().Split('='); //Password
+                        string[] SQlPassVal = arrayValues[3].ToString().Split(new char[] { '=' }, 2); //Password
                         strSqlPassword = SQlPassVal[1].ToString();
 
                         string intsecurity = arrayValues[4].ToString(); //Integrated Security
@@ -509,7 +509,7 @@ namespace UpdateConfig
                             strIntSecurity = Intslecurity[1].ToString();
                         }
                     }
-                    else if (xNode.Attributes["name"].Value == "Connectionstring") //Windows Authentication
+                    else if (xNode.Attributes?["name"]?.Value == "Connectionstring") //Windows Authentication
                     {
                         string[] arrayValues = xNode.Attributes["connectionString"].Value.Split(';');
 
@@ -605,11 +605,13 @@ namespace UpdateConfig
         {
             try
             {
-                XmlTextWriter writer = new XmlTextWriter(cfgDocPath, null);
-                writer.Formatting = Formatting.Indented;
-                cfgDoc.WriteTo(writer);
-                writer.Flush();
-                writer.Close();
+                using (XmlTextWriter writer = new XmlTextWriter(cfgDocPath, null))
+                {
+                    writer.Formatting = Formatting.Indented;
+                    cfgDoc.WriteTo(writer);
+                    writer.Flush();
+                    writer.Close();
+                }
             }
             catch
             {
