@@ -56,7 +56,7 @@ namespace UpdateConfig
                     txtPassword.Text = "";
                     txtmdbPath.Text = "";
                     cmbDataServer.Text = UClass.strSqlWindowServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlWindowDatabse.ToString();
+                    cmbDBName.Text = UClass.strSqlWindowDatabase.ToString();
                     }
                 }
             catch (Exception ex)
@@ -71,7 +71,7 @@ namespace UpdateConfig
                 grpAccess.Enabled = true;
                 grpSqlServer.Enabled = false;
                 UClass.ReadConfigValue(txtmdbPath.Text);
-                txtmdbPath.Text = UClass.strThird;
+                txtmdbPath.Text = UClass.strAccessPath;
                 cmbDataServer.Text = "";
                 cmbDBName.Text = "";
                 txtUserID.Text = "";
@@ -95,7 +95,7 @@ namespace UpdateConfig
                     txtPassword.Text = "";
                     txtmdbPath.Text = "";
                     cmbDataServer.Text = UClass.strSqlWindowServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlWindowDatabse.ToString();
+                    cmbDBName.Text = UClass.strSqlWindowDatabase.ToString();
                     }
                 else
                     {
@@ -127,7 +127,7 @@ namespace UpdateConfig
                     txtPassword.Text = "";
                     txtmdbPath.Text = "";
                     cmbDataServer.Text = UClass.strSqlWindowServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlWindowDatabse.ToString();
+                    cmbDBName.Text = UClass.strSqlWindowDatabase.ToString();
                     }
                 else
                    {
@@ -231,11 +231,11 @@ namespace UpdateConfig
                 {
                 if (e.NewValue.ToString().Trim() == string.Empty)
                     {
-                    BalloonTip objFireBtn = new BalloonTip();
-                    objFireBtn.AutoCloseTimeOut = 5;
-                    objFireBtn.SetBalloonText(gridSetProcesses, "The cell should not be empty. Please enter a value");
-                    objFireBtn.ShowBalloon(gridSetProcesses);
-                    objFireBtn.Dispose();
+                    BalloonTip balloon = new BalloonTip();
+                    balloon.AutoCloseTimeOut = 5;
+                    balloon.SetBalloonText(gridSetProcesses, "The cell should not be empty. Please enter a value");
+                    balloon.ShowBalloon(gridSetProcesses);
+                    balloon.Dispose();
                     }
                 else
                     {
@@ -245,22 +245,22 @@ namespace UpdateConfig
                             (e.NewValue.ToString().Contains("<"))||
                             (e.NewValue.ToString().Contains("|")))
                         {
-                        BalloonTip objFireBtn = new BalloonTip();
-                        objFireBtn.AutoCloseTimeOut = 5;
-                        objFireBtn.SetBalloonText(gridSetProcesses, "name cannot contain any of the follwing charaectors  ? , > , < , | , ' , * ");
-                        objFireBtn.ShowBalloon(gridSetProcesses);
+                        BalloonTip balloon = new BalloonTip();
+                        balloon.AutoCloseTimeOut = 5;
+                        balloon.SetBalloonText(gridSetProcesses, "name cannot contain any of the follwing charaectors  ? , > , < , | , ' , * ");
+                        balloon.ShowBalloon(gridSetProcesses);
                         e.NewValue = null;
-                        objFireBtn.Dispose();
+                        balloon.Dispose();
                         }
                     }
                 }
             else
                 {
-                BalloonTip objFireBtn = new BalloonTip();
-                objFireBtn.AutoCloseTimeOut = 5;
-                objFireBtn.SetBalloonText(gridSetProcesses, "The cell should not be empty. Please enter a value");
-                objFireBtn.ShowBalloon(gridSetProcesses);
-                objFireBtn.Dispose();
+                BalloonTip balloon = new BalloonTip();
+                balloon.AutoCloseTimeOut = 5;
+                balloon.SetBalloonText(gridSetProcesses, "The cell should not be empty. Please enter a value");
+                balloon.ShowBalloon(gridSetProcesses);
+                balloon.Dispose();
                 }
             }
         private void cellinsertionRow1column2_ValueChanging(object sender, Xceed.Grid.ValueChangingEventArgs e)
@@ -269,11 +269,11 @@ namespace UpdateConfig
                 {
                 if (e.NewValue.ToString().Trim() == string.Empty)
                     {
-                    BalloonTip objFireBtn = new BalloonTip();
-                    objFireBtn.AutoCloseTimeOut = 5;
-                    objFireBtn.SetBalloonText(gridSetProcesses, "The cell should not be empty. Please enter a value");
-                    objFireBtn.ShowBalloon(gridSetProcesses);
-                    objFireBtn.Dispose();
+                    BalloonTip balloon = new BalloonTip();
+                    balloon.AutoCloseTimeOut = 5;
+                    balloon.SetBalloonText(gridSetProcesses, "The cell should not be empty. Please enter a value");
+                    balloon.ShowBalloon(gridSetProcesses);
+                    balloon.Dispose();
                     }
                 else
                     {
@@ -283,22 +283,22 @@ namespace UpdateConfig
                             (e.NewValue.ToString().Contains("<")) ||
                             (e.NewValue.ToString().Contains("|")))
                         {
-                        BalloonTip objFireBtn = new BalloonTip();
-                        objFireBtn.AutoCloseTimeOut = 5;
-                        objFireBtn.SetBalloonText(gridSetProcesses, "name cannot contain any of the follwing charaectors  ? , > , < , | , ' , *");
-                        objFireBtn.ShowBalloon(gridSetProcesses);
+                        BalloonTip balloon = new BalloonTip();
+                        balloon.AutoCloseTimeOut = 5;
+                        balloon.SetBalloonText(gridSetProcesses, "name cannot contain any of the follwing charaectors  ? , > , < , | , ' , *");
+                        balloon.ShowBalloon(gridSetProcesses);
                         e.NewValue = null;
-                        objFireBtn.Dispose();
+                        balloon.Dispose();
                         }
                     }
                 }
             else
                 {
-                BalloonTip objFireBtn = new BalloonTip();
-                objFireBtn.AutoCloseTimeOut = 5;
-                objFireBtn.SetBalloonText(gridSetProcesses, "The cell should not be empty. Please enter a value");
-                objFireBtn.ShowBalloon(gridSetProcesses);
-                objFireBtn.Dispose();
+                BalloonTip balloon = new BalloonTip();
+                balloon.AutoCloseTimeOut = 5;
+                balloon.SetBalloonText(gridSetProcesses, "The cell should not be empty. Please enter a value");
+                balloon.ShowBalloon(gridSetProcesses);
+                balloon.Dispose();
                 }
             }
         private void btnRefreshServer_Click(object sender, EventArgs e)
@@ -553,11 +553,11 @@ namespace UpdateConfig
                     _connectionString = (objXNode.Attributes["connectionString"].Value);
                     OleDbConnection objACCSqlCon = new OleDbConnection(_connectionString);
                     objACCSqlCon.Open();
-                    OleDbDataAdapter objtAccAdap = new OleDbDataAdapter();
+                    OleDbDataAdapter objAccAdap = new OleDbDataAdapter();
                     try
                         {
-                        objtAccAdap = new OleDbDataAdapter("SELECT Project,ProjectID FROM tblProjects", objACCSqlCon);
-                        objtAccAdap.Fill(dtbltemp);
+                        objAccAdap = new OleDbDataAdapter("SELECT Project,ProjectID FROM tblProjects", objACCSqlCon);
+                        objAccAdap.Fill(dtbltemp);
                         objACCSqlCon.Close();
                         }
                     catch

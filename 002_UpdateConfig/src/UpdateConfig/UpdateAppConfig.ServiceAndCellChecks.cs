@@ -256,9 +256,9 @@ namespace UpdateConfig
                         blnService = true;
                     }
                 }
-                catch (Exception mangementException)
+                catch (Exception managementException)
                 {
-                    throw mangementException;
+                    throw managementException;
                 }
             }
 

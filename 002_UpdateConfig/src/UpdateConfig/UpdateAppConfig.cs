@@ -233,13 +233,13 @@ namespace UpdateConfig
 
                 // Opened read-only under HKLM. A missing key means "not configured" and sends the
                 // constructor down the free-port search below.
-                RegistryKey Proprity = Registry.LocalMachine.OpenSubKey(KeyPath);
-                if (Proprity != null)
+                RegistryKey ConfiguredKey = Registry.LocalMachine.OpenSubKey(KeyPath);
+                if (ConfiguredKey != null)
                 {
                     // If the key exists but holds no "Configure" value, ToString throws. The outer
                     // catch then skips the rest of the constructor, so both boxes stay blank.
-                    strConfiguredOrNot = Proprity.GetValue("Configure").ToString();
-                    Proprity.Close();
+                    strConfiguredOrNot = ConfiguredKey.GetValue("Configure").ToString();
+                    ConfiguredKey.Close();
                 }
                 else
                 {
@@ -533,13 +533,13 @@ namespace UpdateConfig
 
                 // Reads the Windows service entry. When the entry is missing, the start value
                 // stays 0 and the service is shown as enabled.
-                RegistryKey ServiceName = Registry.LocalMachine.OpenSubKey(@"SYSTEM\CurrentControlSet\Services\FENROTOR Process Monitor Service", true);
+                RegistryKey ServiceKey = Registry.LocalMachine.OpenSubKey(@"SYSTEM\CurrentControlSet\Services\FENROTOR Process Monitor Service", true);
                 int intStartupValue = 0;
 
-                if (ServiceName != null)
+                if (ServiceKey != null)
                 {
-                    intStartupValue = System.Convert.ToInt32(ServiceName.GetValue("Start"));
-                    ServiceName.Close();
+                    intStartupValue = System.Convert.ToInt32(ServiceKey.GetValue("Start"));
+                    ServiceKey.Close();
                 }
 
 
@@ -587,17 +587,17 @@ namespace UpdateConfig
                     if (strConfiguredOrNot == string.Empty)
                     {
                         string KeyPath = @"SOFTWARE\\FENROTOR World\\FENROTOR FlexReport";
-                        RegistryKey Proprity = Registry.LocalMachine.OpenSubKey(KeyPath);
-                        if (Proprity != null)
+                        RegistryKey FlexReportKey = Registry.LocalMachine.OpenSubKey(KeyPath);
+                        if (FlexReportKey != null)
                         {
-                            string[] valueNames = Proprity.GetValueNames();
+                            string[] valueNames = FlexReportKey.GetValueNames();
                             if (valueNames.Length != 0)
                             {
                                 if (valueNames.Contains("MDB"))
                                 {
-                                    if (Proprity.GetValue("MDB").ToString() != string.Empty)
+                                    if (FlexReportKey.GetValue("MDB").ToString() != string.Empty)
                                     {
-                                        DbAccessPath = Proprity.GetValue("MDB").ToString();
+                                        DbAccessPath = FlexReportKey.GetValue("MDB").ToString();
                                     }
                                     else
                                     {
@@ -613,7 +613,7 @@ namespace UpdateConfig
                             {
                                 DbAccessPath = txtmdbPath.Text;
                             }
-                            Proprity.Close();
+                            FlexReportKey.Close();
                         }
                         else
                         {
@@ -684,20 +684,20 @@ namespace UpdateConfig
                     OptWindows.Checked = true;
                     txtmdbPath.Text = "";
                     cmbDataServer.Text = UClass.strSqlWindowServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlWindowDatabse.ToString();
+                    cmbDBName.Text = UClass.strSqlWindowDatabase.ToString();
                 }
 
 
                 int iProcPriority;
                 // read the saved registry key value for process priority
-                RegistryKey FENROTORProcProrityKey = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\FENROTOR World\FENROTOR Process Monitor Service\ServicePriority");
+                RegistryKey FENROTORProcPriorityKey = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\FENROTOR World\FENROTOR Process Monitor Service\ServicePriority");
                 // A missing "iProcPriority" value converts to 0 and selects index 0. Values
                 // outside 0–3 fall back to index 2.
-                if (FENROTORProcProrityKey != null)
+                if (FENROTORProcPriorityKey != null)
                 {
                     // convert to integer
-                    iProcPriority = System.Convert.ToInt32(FENROTORProcProrityKey.GetValue("iProcPriority"));
-                    FENROTORProcProrityKey.Close();
+                    iProcPriority = System.Convert.ToInt32(FENROTORProcPriorityKey.GetValue("iProcPriority"));
+                    FENROTORProcPriorityKey.Close();
                     if (iProcPriority >= 0 && iProcPriority < 4)
                     {
                         cmbProcessPriority.SelectedIndex = iProcPriority;
@@ -713,21 +713,21 @@ namespace UpdateConfig
                     cmbProcessPriority.SelectedIndex = 2;
                 }
 
-                RegistryKey UsageTimeOnlyProrityKey = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\FENROTOR World\FENROTOR Process Monitor Service\UsageTimeOnly");
+                RegistryKey UsageTimeOnlyKey = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\FENROTOR World\FENROTOR Process Monitor Service\UsageTimeOnly");
                 RegistryKey FENROTOR_CPUKey = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\FENROTOR World\FENROTOR Process Monitor Service\CPU");
 
                 // A missing "chkUsageTimeOnly" value makes ToString throw. The catch then leaves
                 // the checkbox as it was.
-                if (UsageTimeOnlyProrityKey != null)
+                if (UsageTimeOnlyKey != null)
                 {
                     try
                     {
-                        chkUsageTimeOnly.Checked = System.Convert.ToBoolean(UsageTimeOnlyProrityKey.GetValue("chkUsageTimeOnly").ToString());
+                        chkUsageTimeOnly.Checked = System.Convert.ToBoolean(UsageTimeOnlyKey.GetValue("chkUsageTimeOnly").ToString());
                     }
                     catch
                     {
                     }
-                    UsageTimeOnlyProrityKey.Close();
+                    UsageTimeOnlyKey.Close();
                 }
 
                 // The handler is called directly, so whatever it sets up follows the current state

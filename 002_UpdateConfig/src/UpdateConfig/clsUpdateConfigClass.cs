@@ -8,14 +8,14 @@ namespace UpdateConfig
     public class clsUpdateConfigClass : System.Configuration.AppSettingsReader
     {
         public string docName = String.Empty;
-        public string strThird = String.Empty;
+        public string strAccessPath = String.Empty;
         public string strSqlServerName = String.Empty;
         public string strSqlDatabase = String.Empty;
         public string strSqlUserId = String.Empty;
         public string strSqlPassword = String.Empty;
         public string strIntSecurity = String.Empty;
         public string strSqlWindowServerName = String.Empty;
-        public string strSqlWindowDatabse = String.Empty;
+        public string strSqlWindowDatabase = String.Empty;
         public string strWindowsIntSecurity = String.Empty;
 
         private XmlNode node;
@@ -483,8 +483,8 @@ namespace UpdateConfig
                     if (xNode.Attributes?["name"]?.Value == "ConnectionstringAccess")
                     {
                         string[] arrayValues = xNode.Attributes["connectionString"].Value.Split(';');
-                        string[] ThirdValue = arrayValues[1].ToString().Split('=');
-                        strThird = ThirdValue[1].ToString();
+                        string[] AccessPathVal = arrayValues[1].ToString().Split('=');
+                        strAccessPath = AccessPathVal[1].ToString();
                     }
                     else if (xNode.Attributes?["name"]?.Value == "ConnectionStringServer") //Sql Server
                     {
@@ -496,17 +496,17 @@ namespace UpdateConfig
                         string[] DBVal = arrayValues[1].ToString().Split('='); //Initial Catalog
                         strSqlDatabase = DBVal[1].ToString();
 
-                        string[] SQlUserVal = arrayValues[2].ToString().Split('='); //User ID
-                        strSqlUserId = SQlUserVal[1].ToString();
+                        string[] SqlUserVal = arrayValues[2].ToString().Split('='); //User ID
+                        strSqlUserId = SqlUserVal[1].ToString();
 
-                        string[] SQlPassVal = arrayValues[3].ToString().Split(new char[] { '=' }, 2); //Password
-                        strSqlPassword = SQlPassVal[1].ToString();
+                        string[] SqlPassVal = arrayValues[3].ToString().Split(new char[] { '=' }, 2); //Password
+                        strSqlPassword = SqlPassVal[1].ToString();
 
                         string intsecurity = arrayValues[4].ToString(); //Integrated Security
-                        string[] Intslecurity = intsecurity.Split('=');
+                        string[] IntSecurityVal = intsecurity.Split('=');
                         if (Convert.ToBoolean(intsecurity.Contains("=")))
                         {
-                            strIntSecurity = Intslecurity[1].ToString();
+                            strIntSecurity = IntSecurityVal[1].ToString();
                         }
                     }
                     else if (xNode.Attributes?["name"]?.Value == "Connectionstring") //Windows Authentication
@@ -517,7 +517,7 @@ namespace UpdateConfig
                         strSqlWindowServerName = ServerVal[1].ToString();
 
                         string[] DBVal = arrayValues[1].ToString().Split('='); //Initial Catalog
-                        strSqlWindowDatabse = DBVal[1].ToString();
+                        strSqlWindowDatabase = DBVal[1].ToString();
 
                         string[] Windowsintsecurity = arrayValues[2].ToString().Split('='); //Integrated Security
                         strWindowsIntSecurity = Windowsintsecurity[1].ToString();
