@@ -49,8 +49,6 @@ namespace UpdateConfig
 
         private void btnConfigure_Click(object sender, EventArgs e)
         {
-            string executableFilePath = string.Empty;
-
             try
             {
                 if (gridSetProcesses.DataRows.Count > 0)
@@ -276,7 +274,6 @@ namespace UpdateConfig
                     return;
                 }
 
-                string strdataserver = string.Empty;
                 clsUpdateConfigClass ObjUpdateConfigClass = new clsUpdateConfigClass();
                 ObjUpdateConfigClass.SetServicePath(null);
 
@@ -289,7 +286,7 @@ namespace UpdateConfig
                     }
                     catch (Exception error)
                     {
-                        MessageBoxEx.Show(this,error.Message.ToString(), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                        MessageBoxEx.Show(this,error.Message, "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
                     }
                 }
 
@@ -298,12 +295,10 @@ namespace UpdateConfig
                     if (optSQL.Checked == true)
                     {
                         ObjUpdateConfigClass.UpdateInstance(txtUserID.Text, txtPassword.Text, cmbDataServer.Text, cmbDBName.Text, "", "SQL");
-                        string connString = "server=" + cmbDataServer.Text + ";Initial Catalog=" + cmbDBName.Text + ";User ID=" + txtUserID.Text + ";Password=" + txtPassword.Text + "; Integrated Security=false;";
                     }
                     else
                     {
                         ObjUpdateConfigClass.UpdateInstance(txtUserID.Text, txtPassword.Text, cmbDataServer.Text, cmbDBName.Text, "", "Windows");
-                        string connString = "server=" + cmbDataServer.Text + ";Initial Catalog=" + cmbDBName.Text + "; Integrated Security=true;";
                     }
 
                 }
@@ -317,7 +312,7 @@ namespace UpdateConfig
                         }
                         catch (Exception error)
                         {
-                            MessageBoxEx.Show(this,error.Message.ToString(), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                            MessageBoxEx.Show(this,error.Message, "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
                         }
                     }
                     else
@@ -375,7 +370,7 @@ namespace UpdateConfig
             }
             catch (Exception ex)
             {
-                MessageBoxEx.Show(this, "Config error: " + ex.Message.ToString(), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBoxEx.Show(this, "Config error: " + ex.Message, "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
         }
 
@@ -442,7 +437,7 @@ namespace UpdateConfig
             }
             catch (Exception ex)
             {
-                MessageBoxEx.Show(this, "Start service error: " + ex.Message.ToString(), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBoxEx.Show(this, "Start service error: " + ex.Message, "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
 
         }
@@ -491,7 +486,7 @@ namespace UpdateConfig
             }
             catch (Exception ex)
             {
-                MessageBoxEx.Show(this, "Stop service error: " + ex.Message.ToString(), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBoxEx.Show(this, "Stop service error: " + ex.Message, "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
         }
 
@@ -587,7 +582,7 @@ namespace UpdateConfig
             }
             catch (Exception ex)
             {
-                MessageBoxEx.Show(this, "Test connection error: " + ex.Message.ToString(), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBoxEx.Show(this, "Test connection error: " + ex.Message, "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
         }
 
@@ -641,7 +636,7 @@ namespace UpdateConfig
             }
             catch (Exception ex)
             {
-                MessageBoxEx.Show(this, "Test service error: " + ex.Message.ToString(), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBoxEx.Show(this, "Test service error: " + ex.Message, "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
         }
 

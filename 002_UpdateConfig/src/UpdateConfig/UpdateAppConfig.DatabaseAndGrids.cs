@@ -42,10 +42,10 @@ namespace UpdateConfig
                     txtPassword.Enabled = true;
                     UClass.ReadConfigValue(txtmdbPath.Text);
                     txtmdbPath.Text = "";
-                    cmbDataServer.Text = UClass.strSqlServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlDatabase.ToString();
-                    txtUserID.Text = UClass.strSqlUserId.ToString();
-                    txtPassword.Text = UClass.strSqlPassword.ToString();
+                    cmbDataServer.Text = UClass.strSqlServerName;
+                    cmbDBName.Text = UClass.strSqlDatabase;
+                    txtUserID.Text = UClass.strSqlUserId;
+                    txtPassword.Text = UClass.strSqlPassword;
                     }
                 if (OptWindows.Checked == true)
                     {
@@ -55,13 +55,13 @@ namespace UpdateConfig
                     txtUserID.Text = "";
                     txtPassword.Text = "";
                     txtmdbPath.Text = "";
-                    cmbDataServer.Text = UClass.strSqlWindowServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlWindowDatabase.ToString();
+                    cmbDataServer.Text = UClass.strSqlWindowServerName;
+                    cmbDBName.Text = UClass.strSqlWindowDatabase;
                     }
                 }
             catch (Exception ex)
                 {
-                MessageBoxEx.Show(this, ("SQL Server checked changed error: " + ex.Message.ToString()), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBoxEx.Show(this, ("SQL Server checked changed error: " + ex.Message), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 }
             }
         private void rdoAccess_CheckedChanged(object sender, EventArgs e)
@@ -79,7 +79,7 @@ namespace UpdateConfig
                 }
             catch (Exception ex)
                 {
-                MessageBoxEx.Show(this, ("Access checked changed error: " + ex.Message.ToString()), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBoxEx.Show(this, ("Access checked changed error: " + ex.Message), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 }
             }
         private void optSQL_CheckedChanged(object sender, EventArgs e)
@@ -94,8 +94,8 @@ namespace UpdateConfig
                     txtUserID.Text = "";
                     txtPassword.Text = "";
                     txtmdbPath.Text = "";
-                    cmbDataServer.Text = UClass.strSqlWindowServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlWindowDatabase.ToString();
+                    cmbDataServer.Text = UClass.strSqlWindowServerName;
+                    cmbDBName.Text = UClass.strSqlWindowDatabase;
                     }
                 else
                     {
@@ -103,15 +103,15 @@ namespace UpdateConfig
                     txtPassword.Enabled = true;
                     UClass.ReadConfigValue(txtmdbPath.Text);
                     txtmdbPath.Text = "";
-                    cmbDataServer.Text = UClass.strSqlServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlDatabase.ToString();
-                    txtUserID.Text = UClass.strSqlUserId.ToString();
-                    txtPassword.Text = UClass.strSqlPassword.ToString();
+                    cmbDataServer.Text = UClass.strSqlServerName;
+                    cmbDBName.Text = UClass.strSqlDatabase;
+                    txtUserID.Text = UClass.strSqlUserId;
+                    txtPassword.Text = UClass.strSqlPassword;
                     }
                 }
             catch (Exception ex)
                 {
-                MessageBoxEx.Show(this, ("OptSQL error: " + ex.Message.ToString()), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBoxEx.Show(this, ("OptSQL error: " + ex.Message), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 }
             }
         private void OptWindows_CheckedChanged(object sender, EventArgs e)
@@ -126,8 +126,8 @@ namespace UpdateConfig
                     txtUserID.Text = "";
                     txtPassword.Text = "";
                     txtmdbPath.Text = "";
-                    cmbDataServer.Text = UClass.strSqlWindowServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlWindowDatabase.ToString();
+                    cmbDataServer.Text = UClass.strSqlWindowServerName;
+                    cmbDBName.Text = UClass.strSqlWindowDatabase;
                     }
                 else
                    {
@@ -135,15 +135,15 @@ namespace UpdateConfig
                     txtPassword.Enabled = true;
                     UClass.ReadConfigValue(txtmdbPath.Text);
                     txtmdbPath.Text = "";
-                    cmbDataServer.Text = UClass.strSqlServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlDatabase.ToString();
-                    txtUserID.Text = UClass.strSqlUserId.ToString();
-                    txtPassword.Text = UClass.strSqlPassword.ToString();
+                    cmbDataServer.Text = UClass.strSqlServerName;
+                    cmbDBName.Text = UClass.strSqlDatabase;
+                    txtUserID.Text = UClass.strSqlUserId;
+                    txtPassword.Text = UClass.strSqlPassword;
                     }
                 }
             catch (Exception ex)
                 {
-                MessageBoxEx.Show(this, ("Opt Windows error: " + ex.Message.ToString()), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBoxEx.Show(this, ("Opt Windows error: " + ex.Message), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 }
             }
         private void chkEnableDisabled_CheckedChanged(object sender, EventArgs e)
@@ -198,7 +198,7 @@ namespace UpdateConfig
                 }
             catch (Exception ex)
                 {
-                MessageBoxEx.Show(this, ("Enable Disable Checked error: " + ex.Message.ToString()), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBoxEx.Show(this, ("Enable Disable Checked error: " + ex.Message), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 }
             }
         private void cmbProcessPriority_SelectedIndexChanged(object sender, EventArgs e)
@@ -211,7 +211,7 @@ namespace UpdateConfig
             }
         private void openFileDialog1_FileOk(object sender, CancelEventArgs e)
             {
-            txtmdbPath.Text = openFileDialog1.FileName.ToString();
+            txtmdbPath.Text = openFileDialog1.FileName;
             }
         private void btnClearGrid_Click(object sender, EventArgs e)
             {
@@ -310,7 +310,7 @@ namespace UpdateConfig
                 string[] ObjServer = new string[dtble.Rows.Count + 1];
                 if (ObjServer.Length >= 1)
                     {
-                    string strMachineName = System.Environment.MachineName.ToString();
+                    string strMachineName = System.Environment.MachineName;
                     string strServerDefault = string.Empty;
 
                     RegistryKey keyServices = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(@"SOFTWARE\Microsoft\Microsoft SQL Server\Instance Names\SQL");
@@ -318,7 +318,7 @@ namespace UpdateConfig
                         {
                         foreach (string itm in keyServices.GetValueNames())
                             {
-                            if (itm.ToString() == "MSSQLSERVER")
+                            if (itm == "MSSQLSERVER")
                                 {
                                 strServerDefault = strMachineName;
                                 }

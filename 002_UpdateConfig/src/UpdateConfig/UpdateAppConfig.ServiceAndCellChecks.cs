@@ -47,7 +47,7 @@ namespace UpdateConfig
             }
             catch (Exception exp)
             {
-                MessageBoxEx.Show(this, "Get service URL error: " + exp.Message.ToString(), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBoxEx.Show(this, "Get service URL error: " + exp.Message, "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 strURL = string.Empty;
             }
 

@@ -33,7 +33,6 @@ using Xceed.Grid.Editors;
 using Xceed.Grid.Viewers;
 using System.ServiceProcess;
 using System.Management;
-using UpdateConfig;
 using RenvaZo.localhostProc;
 
 namespace UpdateConfig
@@ -569,7 +568,7 @@ namespace UpdateConfig
 
                 if (!reg.IsMatch(txtIPAddress.Text, 0))
                 {
-                    txtIPAddress.Text = Environment.MachineName.ToString();
+                    txtIPAddress.Text = Environment.MachineName;
                 }
 
                 // The three connection-type strings are compared case-sensitively. Any other value
@@ -641,7 +640,7 @@ namespace UpdateConfig
                                 string strsameFileFound = arr[0] + "\\" + arr[1];
                                 if (DbAccessPath.Contains(strsameFileFound))
                                 {
-                                    DbAccessPath = DbAccessPath.Replace(strsameFileFound, Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles).ToString());
+                                    DbAccessPath = DbAccessPath.Replace(strsameFileFound, Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles));
                                 }
                             }
                             if (File.Exists(DbAccessPath))
@@ -672,10 +671,10 @@ namespace UpdateConfig
                     rdoSqlServer.Checked = true;
                     optSQL.Checked = true;
                     txtmdbPath.Text = "";
-                    cmbDataServer.Text = UClass.strSqlServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlDatabase.ToString();
-                    txtUserID.Text = UClass.strSqlUserId.ToString();
-                    txtPassword.Text = UClass.strSqlPassword.ToString();
+                    cmbDataServer.Text = UClass.strSqlServerName;
+                    cmbDBName.Text = UClass.strSqlDatabase;
+                    txtUserID.Text = UClass.strSqlUserId;
+                    txtPassword.Text = UClass.strSqlPassword;
                 }
                 else if (DefaultConnectionType == "Connectionstring")
                 {
@@ -683,8 +682,8 @@ namespace UpdateConfig
                     rdoSqlServer.Checked = true;
                     OptWindows.Checked = true;
                     txtmdbPath.Text = "";
-                    cmbDataServer.Text = UClass.strSqlWindowServerName.ToString();
-                    cmbDBName.Text = UClass.strSqlWindowDatabase.ToString();
+                    cmbDataServer.Text = UClass.strSqlWindowServerName;
+                    cmbDBName.Text = UClass.strSqlWindowDatabase;
                 }
 
 
@@ -808,7 +807,7 @@ namespace UpdateConfig
                                         // The stored "H:MM" is converted to minutes: "1:30" gives
                                         // 60 + 30 = 90, shown as "90". A value without ':' throws
                                         // at Data[1] and stops the rest of the file from loading.
-                                        string[] Data = node.InnerText.ToString().Split(':');
+                                        string[] Data = node.InnerText.Split(':');
                                         int iHour = (System.Convert.ToInt32(Data[0]) * 60);
                                         int iMinute = System.Convert.ToInt32(Data[1]);
                                         row.Cells["Idle Time Timeout"].Value = (iHour + iMinute).ToString();
@@ -832,35 +831,35 @@ namespace UpdateConfig
                             {
                                 this.chkCPU.Checked = System.Convert.ToBoolean(xnode.InnerText);
                             }
-                            else if (xnode.Name.ToString() == "SuspendUntilProjectDialogBoxIsClosed")
+                            else if (xnode.Name == "SuspendUntilProjectDialogBoxIsClosed")
                             {
                                 ckBSuspendUntilProjectDialogBoxIsClosed.Checked = System.Convert.ToBoolean(xnode.InnerText);
                             }
-                            else if (xnode.Name.ToString() == "MandatoryProjectSelection")
+                            else if (xnode.Name == "MandatoryProjectSelection")
                             {
                                 ckBMandatoryProjectSelection.Checked = System.Convert.ToBoolean(xnode.InnerText);
                             }
-                            else if (xnode.Name.ToString() == "SetFocusToClientDialogBox")
+                            else if (xnode.Name == "SetFocusToClientDialogBox")
                             {
                                 ckBSetFocusToClientDialogBox.Checked = System.Convert.ToBoolean(xnode.InnerText);
                             }
-                            else if (xnode.Name.ToString() == "MinimalProcessMonitorUI")
+                            else if (xnode.Name == "MinimalProcessMonitorUI")
                             {
                                 ckBMinimalProcessMonitorUI.Checked = System.Convert.ToBoolean(xnode.InnerText);
                             }
-                            else if (xnode.Name.ToString() == "ProjectList")
+                            else if (xnode.Name == "ProjectList")
                             {
                                 ckBProjectListOption.Checked = System.Convert.ToBoolean(xnode.InnerText);
                             }
-                            else if (xnode.Name.ToString() == "HideIcon")
+                            else if (xnode.Name == "HideIcon")
                             {
                                 ckBClientIconVisible.Checked = System.Convert.ToBoolean(xnode.InnerText);
                             }
-                            else if (xnode.Name.ToString() == "UpdationTimeCheck")
+                            else if (xnode.Name == "UpdationTimeCheck")
                             {
                                 ckBClientUpdationOption.Checked = System.Convert.ToBoolean(xnode.InnerText);
                             }
-                            else if (xnode.Name.ToString() == "UpdationTimes")
+                            else if (xnode.Name == "UpdationTimes")
                             {
                                 // Each non-empty Time child becomes one row of the update-time
                                 // grid, in file order.
@@ -899,7 +898,7 @@ namespace UpdateConfig
             {
                 // Any other error in Load is shown with a "Load error:" prefix, and the form stays
                 // open.
-                MessageBoxEx.Show(this, "Load error: " + ex.Message.ToString(), "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBoxEx.Show(this, "Load error: " + ex.Message, "FENROTOR Process Monitor", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
         }
 

@@ -12,7 +12,6 @@ using System.Drawing.Drawing2D;
 using System.ComponentModel;
 using System.Windows.Forms;
 using System.Drawing.Design;
-using UpdateConfig;
 
 namespace UpdateConfig
 {

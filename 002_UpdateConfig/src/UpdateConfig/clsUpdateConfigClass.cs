@@ -322,7 +322,6 @@ namespace UpdateConfig
             xmlDoc = new XmlDocument();
             xmlDoc.XmlResolver = null;
             xmlDoc.Load(AppDomain.CurrentDomain.BaseDirectory + "FENROTOR Process Monitor Service.exe.config");
-            XmlNode node = xmlDoc.SelectSingleNode("configuration/connectionStrings");
             return xmlDoc;
         }
         /// <summary>
@@ -376,7 +375,6 @@ namespace UpdateConfig
             else
             {
                 cs = "server=" + servername + ";Initial Catalog=" + DBName + ";Integrated Security=true;";
-                var count = node.ChildNodes.Count;
 
                 foreach (XmlNode xNode in node)
                 {
@@ -483,44 +481,44 @@ namespace UpdateConfig
                     if (xNode.Attributes?["name"]?.Value == "ConnectionstringAccess")
                     {
                         string[] arrayValues = xNode.Attributes["connectionString"].Value.Split(';');
-                        string[] AccessPathVal = arrayValues[1].ToString().Split('=');
-                        strAccessPath = AccessPathVal[1].ToString();
+                        string[] AccessPathVal = arrayValues[1].Split('=');
+                        strAccessPath = AccessPathVal[1];
                     }
                     else if (xNode.Attributes?["name"]?.Value == "ConnectionStringServer") //Sql Server
                     {
                         string[] arrayValues = xNode.Attributes["connectionString"].Value.Split(';');
 
-                        string[] ServerVal = arrayValues[0].ToString().Split('=');//Data Source
-                        strSqlServerName = ServerVal[1].ToString();
+                        string[] ServerVal = arrayValues[0].Split('=');//Data Source
+                        strSqlServerName = ServerVal[1];
 
-                        string[] DBVal = arrayValues[1].ToString().Split('='); //Initial Catalog
-                        strSqlDatabase = DBVal[1].ToString();
+                        string[] DBVal = arrayValues[1].Split('='); //Initial Catalog
+                        strSqlDatabase = DBVal[1];
 
-                        string[] SqlUserVal = arrayValues[2].ToString().Split('='); //User ID
-                        strSqlUserId = SqlUserVal[1].ToString();
+                        string[] SqlUserVal = arrayValues[2].Split('='); //User ID
+                        strSqlUserId = SqlUserVal[1];
 
-                        string[] SqlPassVal = arrayValues[3].ToString().Split(new char[] { '=' }, 2); //Password
-                        strSqlPassword = SqlPassVal[1].ToString();
+                        string[] SqlPassVal = arrayValues[3].Split(new char[] { '=' }, 2); //Password
+                        strSqlPassword = SqlPassVal[1];
 
-                        string intsecurity = arrayValues[4].ToString(); //Integrated Security
+                        string intsecurity = arrayValues[4]; //Integrated Security
                         string[] IntSecurityVal = intsecurity.Split('=');
-                        if (Convert.ToBoolean(intsecurity.Contains("=")))
+                        if (intsecurity.Contains("="))
                         {
-                            strIntSecurity = IntSecurityVal[1].ToString();
+                            strIntSecurity = IntSecurityVal[1];
                         }
                     }
                     else if (xNode.Attributes?["name"]?.Value == "Connectionstring") //Windows Authentication
                     {
                         string[] arrayValues = xNode.Attributes["connectionString"].Value.Split(';');
 
-                        string[] ServerVal = arrayValues[0].ToString().Split('=');//Data Source
-                        strSqlWindowServerName = ServerVal[1].ToString();
+                        string[] ServerVal = arrayValues[0].Split('=');//Data Source
+                        strSqlWindowServerName = ServerVal[1];
 
-                        string[] DBVal = arrayValues[1].ToString().Split('='); //Initial Catalog
-                        strSqlWindowDatabase = DBVal[1].ToString();
+                        string[] DBVal = arrayValues[1].Split('='); //Initial Catalog
+                        strSqlWindowDatabase = DBVal[1];
 
-                        string[] Windowsintsecurity = arrayValues[2].ToString().Split('='); //Integrated Security
-                        strWindowsIntSecurity = Windowsintsecurity[1].ToString();
+                        string[] Windowsintsecurity = arrayValues[2].Split('='); //Integrated Security
+                        strWindowsIntSecurity = Windowsintsecurity[1];
                     }
                 }
             }
@@ -544,15 +542,15 @@ namespace UpdateConfig
             {
                 if (node.Attributes["defaultDatabase"].Value == "ConnectionstringAccess")
                 {
-                    defaultDatabase = node.Attributes["defaultDatabase"].Value.ToString();
+                    defaultDatabase = node.Attributes["defaultDatabase"].Value;
                 }
                 else if (node.Attributes["defaultDatabase"].Value == "ConnectionStringServer")
                 {
-                    defaultDatabase = node.Attributes["defaultDatabase"].Value.ToString();
+                    defaultDatabase = node.Attributes["defaultDatabase"].Value;
                 }
                 else if (node.Attributes["defaultDatabase"].Value == "Connectionstring")
                 {
-                    defaultDatabase = node.Attributes["defaultDatabase"].Value.ToString();
+                    defaultDatabase = node.Attributes["defaultDatabase"].Value;
                 }
             }
             catch
