@@ -1,4 +1,4 @@
-''' <summary>A8, A9: the encrypted product list opens each licence, or deactivates it.</summary>
+''' <summary>The encrypted product list opens each licence, or deactivates it.</summary>
 Public Class ElevateTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>A10, A11: the desktop alert and what a click on it opens.</summary>
+''' <summary>The desktop alert and what a click on it opens.</summary>
 Public Class NotificationTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>A5-A7: the parameter file in the temp folder and the answer file.</summary>
+''' <summary>The parameter file in the temp folder and the answer file.</summary>
 Public Class ParamFileTests
 
     Private Shared Function DayCode() As String

@@ -1,4 +1,4 @@
-''' <summary>A1-A4: the start without arguments, the 99e... text, the network licence and the purchase trial.</summary>
+''' <summary>The start without arguments, the 99e... text, the network licence and the purchase trial.</summary>
 Public Class StartTests
 
     <Fact>

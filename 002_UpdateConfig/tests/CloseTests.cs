@@ -5,7 +5,7 @@ using static UpdateConfig.Tests.Configurator;
 
 namespace UpdateConfig.Tests
 {
-    /// <summary>U12: Exit asks according to what was done, and stores the service's priority.</summary>
+    /// <summary>Exit asks according to what was done, and stores the service's priority.</summary>
     [Collection(StandIns.Name)]
     public class CloseTests
     {

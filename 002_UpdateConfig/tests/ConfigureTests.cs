@@ -8,7 +8,7 @@ using static UpdateConfig.Tests.Configurator;
 
 namespace UpdateConfig.Tests
 {
-    /// <summary>U6: Configure writes Processes.xml, the service's config and its own.</summary>
+    /// <summary>Configure writes Processes.xml, the service's config and its own.</summary>
     [Collection(StandIns.Name)]
     public class ConfigureTests
     {

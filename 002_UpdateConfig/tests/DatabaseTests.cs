@@ -9,7 +9,7 @@ using static UpdateConfig.Tests.Configurator;
 
 namespace UpdateConfig.Tests
 {
-    /// <summary>U5, U7, U10: the SQL Server list, the connection test and the project list, against the SQL Server stand-in and an Access database file.</summary>
+    /// <summary>The SQL Server list, the connection test and the project list, against the SQL Server stand-in and an Access database file.</summary>
     [Collection(StandIns.Name)]
     public class DatabaseTests
     {

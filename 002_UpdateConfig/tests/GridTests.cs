@@ -8,7 +8,7 @@ using static UpdateConfig.Tests.Configurator;
 
 namespace UpdateConfig.Tests
 {
-    /// <summary>U2, U3, U11: the processes grid, its columns and the update times.</summary>
+    /// <summary>The processes grid, its columns and the update times.</summary>
     [Collection(StandIns.Name)]
     public class GridTests
     {

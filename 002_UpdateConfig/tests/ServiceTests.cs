@@ -6,7 +6,7 @@ using static UpdateConfig.Tests.Configurator;
 
 namespace UpdateConfig.Tests
 {
-    /// <summary>U8, U9: the service buttons, against the service stand-in registered as its installer does.</summary>
+    /// <summary>The service buttons, against the service stand-in registered as its installer does.</summary>
     [Collection(StandIns.Name)]
     public class ServiceTests
     {
